@@ -1,0 +1,51 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class FrmDebug
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.ListBoxTrace = New System.Windows.Forms.ListBox
+        Me.SuspendLayout()
+        '
+        'ListBoxTrace
+        '
+        Me.ListBoxTrace.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.ListBoxTrace.FormattingEnabled = True
+        Me.ListBoxTrace.Location = New System.Drawing.Point(0, 0)
+        Me.ListBoxTrace.Name = "ListBoxTrace"
+        Me.ListBoxTrace.Size = New System.Drawing.Size(292, 264)
+        Me.ListBoxTrace.TabIndex = 0
+        '
+        'FrmDebug
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(292, 266)
+        Me.Controls.Add(Me.ListBoxTrace)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.SizableToolWindow
+        Me.Name = "FrmDebug"
+        Me.Text = "Trace"
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents ListBoxTrace As System.Windows.Forms.ListBox
+
+End Class
