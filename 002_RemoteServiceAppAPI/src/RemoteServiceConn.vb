@@ -308,7 +308,7 @@ Public Class RemoteServiceConn
             Me_obj.ProxySocket.EndConnect(ar)
             ' send client type and software version to server
             Dim SendMessage As ArrayList = ArrayList.Synchronized(New ArrayList)
-            Dim iElement As ClsInformationElement = New ClsInformationElement(EnumSoftwareType.EvvofenClient)
+            Dim iElement As ClsInformationElement = New ClsInformationElement(EnumSoftwareType.InterfacorClient)
             SendMessage.Add(iElement)
             iElement = New ClsInformationElement(EnumInformationElementTypes.Version, _
                                                  System.Text.Encoding.ASCII.GetBytes(My.Application.Info.Version.ToString))
@@ -401,7 +401,7 @@ Public Class RemoteServiceConn
 
         ' send client type and software version to server
         Dim SendMessage As ArrayList = ArrayList.Synchronized(New ArrayList)
-        Dim iElement As ClsInformationElement = New ClsInformationElement(EnumSoftwareType.EvvofenClient)
+        Dim iElement As ClsInformationElement = New ClsInformationElement(EnumSoftwareType.InterfacorClient)
         SendMessage.Add(iElement)
         iElement = New ClsInformationElement(EnumInformationElementTypes.Version, _
                                              System.Text.Encoding.ASCII.GetBytes(My.Application.Info.Version.ToString))
@@ -564,7 +564,7 @@ Public Class RemoteServiceConn
                 Dim ie As ClsInformationElement = New ClsInformationElement(TempBuffer)
                 LastResponse = ie.Type
                 Select Case ie.Type
-                    Case EnumInformationElementTypes.EncryptionKey ' try to decrypt and set the encrption key
+                    Case EnumInformationElementTypes.PublicKey ' try to decrypt and set the encrption key
                         Dim csp As New Security.Cryptography.RSACryptoServiceProvider()
                         csp.FromXmlString(System.Text.Encoding.ASCII.GetString(ie.Payload))
                         Dim sharedkey As Byte()
@@ -594,24 +594,24 @@ Public Class RemoteServiceConn
                                 MyLastError = LastError.AUTHENTICATION_FAILED
                         End Select
                         RaiseAuthResponse()
-                    Case EnumInformationElementTypes.DiallerInfo
+                    Case EnumInformationElementTypes.SearchResult
                         If ie.Payload.Length > 0 Then ' a dialler has joined the service
                             Dim info As New DiallerInfo()
                             info.AccountName = Trim(System.Text.Encoding.ASCII.GetString(ie.Payload, 0, ie.Length - 2))
                             info.GroupNumber = BitConverter.ToInt16(ie.Payload, ie.Length - 2)
                             SearchResultList.Add(info)
                         End If
-                    Case EnumInformationElementTypes.DBPollingResponse
+                    Case EnumInformationElementTypes.PollState
                         PollOK = IIf(ie.Payload(0) = 0, 0, 1)
                         If (PollOK = False) Then
                             MyLastError = LastError.DIALLER_NOT_POLLING
                             Disconnect()
                         End If
-                    Case EnumInformationElementTypes.DBUpdated
+                    Case EnumInformationElementTypes.LastPoll
                         ClientState = ClientState.WaitingForDialler
-                    Case EnumInformationElementTypes.DBAccountInUse
+                    Case EnumInformationElementTypes.AccountInUse
                         MyLastError = LastError.ACCOUNT_IS_IN_USE
-                    Case EnumInformationElementTypes.Disconnect
+                    Case EnumInformationElementTypes.Fail
                         Disconnect()
                         Exit Sub
                     Case Else
@@ -630,14 +630,14 @@ Public Class RemoteServiceConn
     End Sub
 
     Private Sub ProcessWaitingForDialler(data As Byte())
-        If data(0) = EnumInformationElementTypes.DiallerJoined Then
+        If data(0) = EnumInformationElementTypes.Connect Then
             ClientState = ClientState.Data
             RaiseDiallerConnectionStatusUpdate(ConnectionStatus.CONNECTED, New TimeSpan)
-        ElseIf data(0) = EnumInformationElementTypes.DiallerArrivalTime Then
+        ElseIf data(0) = EnumInformationElementTypes.Waiting Then
             Dim b As Byte() = New Byte(data(1)) {}
             Dim ts As TimeSpan = New TimeSpan(0, 0, BitConverter.ToInt32(data, 2))
             RaiseDiallerConnectionStatusUpdate(ConnectionStatus.ARIVAL_TIME_UPDATE, ts)
-        ElseIf data(0) = EnumInformationElementTypes.DatabaseUpdate Then
+        ElseIf data(0) = EnumInformationElementTypes.WaitingForDbUpdate Then
             RaiseDiallerConnectionStatusUpdate(ConnectionStatus.DATABASE_UPDATE, New TimeSpan)
         End If
     End Sub
