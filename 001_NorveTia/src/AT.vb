@@ -282,9 +282,9 @@ Public Class AT
         AddHandler RsaComms.ConnectionDissconnected, AddressOf RsaDissconneced
 
         If RsaComms.Connect(Host, CShort(Port)) Then
-            If RsaComms.AuthenticateBasic(UserName, Password) = RemoteServiceAppAPI.EnumAuthenticationResults.ok Then
+            If RsaComms.AuthenticateBasic(UserName, Password) = RemoteServiceAppAPI.EnumAuthenticationResults.Pass Then
                 ' GroupNumber must be numeric and fit a Short, or CShort throws.
-                If RsaComms.StartUploadDownloadSession(AccountName, CShort(GroupNumber)) <> RemoteServiceAppAPI.StartUdlResponses.ok Then
+                If RsaComms.StartUploadDownloadSession(AccountName, CShort(GroupNumber)) <> RemoteServiceAppAPI.StartUdlResponses.SUCCESS_WAITING_FOR_CONNECTION Then
                     AtConnectFailed()
                 End If
             Else
@@ -1085,12 +1085,12 @@ Public Class AT
 
     Private Sub ConnectionStatusUpdate(ByVal status As RemoteServiceAppAPI.ConnectionStatus, ByVal TimeRemaining As TimeSpan)
         Select Case status
-            Case RemoteServiceAppAPI.ConnectionStatus.waiting_for_database_update
+            Case RemoteServiceAppAPI.ConnectionStatus.DATABASE_UPDATE
                 RSAConnectionStatus = "Waiting for database update"
             Case RemoteServiceAppAPI.ConnectionStatus.connected
                 RSAConnectionStatus = "Connected"
                 AtSendConnect()
-            Case RemoteServiceAppAPI.ConnectionStatus.Dialling
+            Case RemoteServiceAppAPI.ConnectionStatus.ARIVAL_TIME_UPDATE
                 ' Zero time remaining while dialling is taken as a timeout: the link is dropped
                 ' and NO CARRIER is sent.
                 If TimeRemaining.TotalSeconds = 0 Then

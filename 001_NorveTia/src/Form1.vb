@@ -813,10 +813,9 @@ Public Class Form1
     Private Sub ProcessAuthenicationResult(ByVal AuthResult As EnumAuthenticationResults)
         Select Case AuthResult
 
-            Case EnumAuthenticationResults.AuthResIncorrect
+            Case EnumAuthenticationResults.Fail
                 MsgBox("Username or password is incorrect")
-            Case EnumAuthenticationResults.AuthResNone
-            Case EnumAuthenticationResults.AuthResSuccess
+            Case EnumAuthenticationResults.Pass
                 ShowStage(EnumGuiSteps.Search)
                 ' ShowStage(Search) has already started any requested session and moved GuiStep to
                 ' CallInProgress, so this call only records the account. The GuiStep check inside
@@ -824,7 +823,7 @@ Public Class Form1
                 If DesiredAccount <> "" Then
                     StartUDLSession(DesiredAccount, DesiredGroup)
                 End If
-            Case EnumAuthenticationResults.AuthResTwoFactor
+            Case EnumAuthenticationResults.AuthCodeRequired
                 ShowStage(EnumGuiSteps.Authenticator)
 
         End Select
@@ -834,11 +833,11 @@ Public Class Form1
     Private Sub ConnectionStatusUpdate(ByVal status As ConnectionStatus, ByVal TimeRemaining As TimeSpan)
         Select Case status
 
-            Case ConnectionStatus.AuthenticatingDoetbase
+            Case ConnectionStatus.DATABASE_UPDATE
                 LabelConnectionStatus.Invoke(New DelegateUpdateCurrentStatus(AddressOf UpdateCurrentStatus), "Waiting For Database Update")
-            Case ConnectionStatus.Connected
+            Case ConnectionStatus.CONNECTED
                 LabelConnectionStatus.Invoke(New DelegateUpdateCurrentStatus(AddressOf UpdateCurrentStatus), "Dialler Connected")
-            Case ConnectionStatus.WaitingForDiallerConnection
+            Case ConnectionStatus.ARIVAL_TIME_UPDATE
                 LabelConnectionStatus.Invoke(New DelegateUpdateCurrentStatus(AddressOf UpdateCurrentStatus), "Waiting For Connection, " & TimeRemaining.ToString & " to go")
         End Select
     End Sub
@@ -890,9 +889,9 @@ Public Class Form1
     Private Delegate Sub DelProcessRSADisconnected()
     Private Sub ProcessRSADisconnected()
 
-        ' Only ErrorInvalidIP shows a message. Every remote disconnect then resets the form.
+        ' Only DIALLER_NOT_POLLING shows a message. Every remote disconnect then resets the form.
         Select Case oPortInfo.RsaComms.LastError
-            Case LastError.ErrorInvalidIP
+            Case LastError.DIALLER_NOT_POLLING
                 MsgBox("The dialler is not polling or is not configured for use with remote services")
 
         End Select

@@ -158,7 +158,7 @@ Public Class FrmSettings
             Next
 
         End If
-        If Start.CurrentMode = Start.RemoteServiceAppMode.Inbound Then
+        If Start.CurrentMode = Start.ApplicationModes.MODE_Single_port Then
             Me.PanelDialStringForwardLength.Visible = False
             Me.PanelOutboundModemTitle.Visible = False
             Me.DataGridViewModems.Visible = False
