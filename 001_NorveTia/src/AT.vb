@@ -542,7 +542,7 @@ Public Class AT
                     RemoveFromCommandBuff(2)
                     ReadDecimal()
                     AtJustSendOK()
-                ElseIf CommandBuffer.Length > 3 Then
+                ElseIf CommandBuffer.Length > 3 AndAlso CommandBuffer.Chars(1) = "M" Then
                     If CommandBuffer.Chars(0) = "+" And CommandBuffer.Chars(1) = "M" And CommandBuffer.Chars(2) = "S" And CommandBuffer.Chars(3) = "=" Then
                         ' +MS= takes the rest of the line as its argument and is accepted without
                         ' effect.

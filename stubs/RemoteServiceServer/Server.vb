@@ -191,8 +191,8 @@ Public Class Server
     ''' </summary>
     Private Sub Session(link As Link, request As Byte())
         Dim account As String = Text.Encoding.ASCII.GetString(request, 0, 32).TrimEnd(Chr(0), " "c)
-        Dim group As Short = BitConverter.ToInt16(request, 32)
-        Dim d As Dialler = Diallers.Find(Function(x) x.Account = account AndAlso x.Group = group)
+        ' Matched on the account alone: a dial at a port (ATD<account>) asks for group 0.
+        Dim d As Dialler = Diallers.Find(Function(x) x.Account = account)
         If d Is Nothing Then
             link.Send(EnumInformationElementTypes.AccessDenied, {0})
             Return

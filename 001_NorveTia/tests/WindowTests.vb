@@ -1,0 +1,85 @@
+''' <summary>
+''' The settings and status windows, shown on the test's display.
+''' </summary>
+Public Class WindowTests
+    ''' <summary>
+    ''' Runs action while closing each message box that it opens, and returns their texts.
+    ''' </summary>
+    Private Shared Function AnsweringMessages(action As Action) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                       If f.GetType().Name.Contains("MessageBox") Then
+                                           ' Mono's message box draws its text itself and keeps it in a field.
+                                           texts.Add(String.Join(" ", f.GetType().GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                                               Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) fi.GetValue(f))))
+                                           f.Close()
+                                       End If
+                                   Next
+                               End Sub
+        timer.Start()
+        action()
+        timer.Dispose()
+        Return texts
+    End Function
+
+    <Fact>
+    Public Sub SettingsAreSavedAndReadBack()
+        Start.CurrentMode = Start.ApplicationModes.MODE_Mulit_Port
+        Global.NorveTia.My.Settings.Connections = New ArrayList
+        Global.NorveTia.My.Settings.Modems = New ArrayList
+        Dim form As New FrmSettings
+        form.Show()
+        form.CheckBoxAutoLogin.Checked = True
+        form.TextBoxForwardLength.Text = "7"
+        Dim row As Integer = form.DataGridView1.Rows.Add("Centre", "127.0.0.1:10005", "engineer", "******")
+        form.DataGridView1.Rows(row).Cells("ConnPsw").Tag = "secret"
+        form.DataGridViewModems.Rows.Add("/dev/ttyMODEM0", "9600", "E0V1")
+        form.ButtonSaveSettings.PerformClick()
+        Assert.True(form.IsDisposed)
+
+        Assert.Equal({"Centre,127.0.0.1:10005,engineer,secret"}, Global.NorveTia.My.Settings.Connections.Cast(Of String)())
+        Global.NorveTia.My.Settings.Reload()
+        Dim again As New FrmSettings
+        again.Show()
+        Assert.True(again.CheckBoxAutoLogin.Checked)
+        Assert.Equal("7", again.TextBoxForwardLength.Text)
+        Dim cells As DataGridViewCellCollection = again.DataGridView1.Rows(0).Cells
+        Assert.Equal({"Centre", "127.0.0.1:10005", "engineer", "******"}, {cells(0).Value, cells(1).Value, cells(2).Value, cells(3).Value})
+        Assert.Equal("secret", cells(3).Tag)
+        Assert.Equal("/dev/ttyMODEM0", again.DataGridViewModems.Rows(0).Cells(0).Value)
+        again.Close()
+    End Sub
+
+    <Fact>
+    Public Sub RowWithoutNameIsRefused()
+        Start.CurrentMode = Start.ApplicationModes.MODE_Single_port
+        Dim form As New FrmSettings
+        form.Show()
+        form.DataGridView1.Rows.Add(Nothing, "127.0.0.1", "engineer", "")
+        Dim messages As List(Of String) = AnsweringMessages(Sub() form.ButtonSaveSettings.PerformClick())
+        Assert.Single(messages)
+        Assert.Contains("does not have a name", messages(0))
+        Assert.False(form.IsDisposed)
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub StatusWindowListsEachPort()
+        Dim idle As New AT With {.PortFriendlyName = "BRAROZO Remote Service Port (COM1)"}
+        Dim dialling As New AT With {.PortFriendlyName = "BRAROZO Remote Service Port (COM2)", .AccountNameRequested = "000001-0",
+                                     .AtState = AT.AT_STATE.DIALLING, .RSAConnectionStatus = "Waiting for poll: 00:00:30 to go"}
+        Dim connected As New AT With {.PortFriendlyName = "BRAROZO Remote Service Port (COM3)", .AtState = AT.AT_STATE.DATA}
+        Start.ActiveRsaPorts = New ArrayList From {idle, dialling, connected}
+        Start.OutboundDriverComms = New OutboundComms
+        Dim form As New FrmStatus
+        form.Show()
+        Dim rows = form.ListViewIncommingPorts.Items.Cast(Of ListViewItem)().Select(
+            Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text))).ToList()
+        Assert.Equal({"BRAROZO Remote Service Port (COM1)||Idle - Waiting for call",
+                      "BRAROZO Remote Service Port (COM2)|000001-0|Waiting for poll: 00:00:30 to go",
+                      "BRAROZO Remote Service Port (COM3)||Connected"}, rows)
+        form.Close()
+    End Sub
+End Class
