@@ -36,6 +36,10 @@ Public Class Form1
     End Sub
 
     Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' The licence gate comes first; a Form1 it disposed goes no further.
+        CheckAndMakeFolders()
+        Initalize()
+        If Me.IsDisposed Then Exit Sub
         LoadSettings()
         FormatControls()
         ShowStage(EnumGuiSteps.LogIn)
@@ -112,6 +116,7 @@ Public Class Form1
     ''' <remarks></remarks>
     Public Sub ShowWindow()
         Me.Show()
+        If Me.IsDisposed Then Exit Sub
         Me.BringToFront()
         Me.WindowState = FormWindowState.Normal
 
@@ -345,6 +350,7 @@ Public Class Form1
     End Sub
 
     Private Sub ButtonLogin2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonLogin2.Click
+        oPortInfo.RsaComms.BeginAuthenticateAdvanced(TextBoxAuthenticatorCode.Text)
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click

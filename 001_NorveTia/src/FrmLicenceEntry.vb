@@ -37,7 +37,7 @@ Public Class FrmLicenceEntry
         PanelLicenceInfo.Visible = True
         Dim Form1 As Form1 = System.Windows.Forms.Application.OpenForms("Form1")
         Dim Key As String = Form1.Licencing.CurrentLicence.EncodedKey
-        If Key IsNot Nothing Then
+        If Key <> "" Then
             TextBox1.Text = Key.Substring(0, 4) + "-" + Key.Substring(4, 4) + "-" + Key.Substring(8, 4) + "-" + Key.Substring(12, 4) + "-" + Key.Substring(16, 4)
         End If
 

@@ -25,6 +25,7 @@ Public Module Start
     Dim FormStatus As FrmStatus
     Dim FormSettings As New FrmSettings
     Dim FormRSA As Form1
+    Dim FormDebug As FrmDebug
     Private log As ILog = LogManager.GetLogger("Remote Service App")
 
 #End Region
@@ -214,9 +215,14 @@ Public Module Start
                 Dim current_top As Integer = FormRSA.Top
                 FormRSA.Location = New System.Drawing.Point(0 - FormRSA.Width, 0 - FormRSA.Height)
                 FormRSA.Show()
-                FormRSA.Hide()
-                FormRSA.StartPosition = FormStartPosition.WindowsDefaultLocation
-                FormRSA.Location = New System.Drawing.Point(current_left + 50, current_top + 50)
+                ' Declining the licence disposes the window; the tray click makes a new one.
+                If Not FormRSA.IsDisposed Then
+                    FormRSA.Hide()
+                    FormRSA.StartPosition = FormStartPosition.WindowsDefaultLocation
+                    FormRSA.Location = New System.Drawing.Point(current_left + 50, current_top + 50)
+                    Dim IpLoopback As New ClsIpLoopback
+                    IpLoopback.start()
+                End If
             Else
                 log.Warn("No valid ports available, application could not start.")
                 Exit Sub
@@ -283,6 +289,11 @@ Public Module Start
         AddHandler iMenuItem.Click, AddressOf SettingsMenuItemClicked
         iMenu.MenuItems.Add(iMenuItem)
 
+        Dim iMenuDebugItem As New MenuItem()
+        iMenuDebugItem.Text = "Debug"
+        AddHandler iMenuDebugItem.Click, AddressOf DebugMenuItemClicked
+        iMenu.MenuItems.Add(iMenuDebugItem)
+
         iMenuExitItem.Text = "Exit"
         AddHandler iMenuExitItem.Click, AddressOf ExitMenuItemClicked
         iMenu.MenuItems.Add(iMenuExitItem)
@@ -320,6 +331,11 @@ Public Module Start
             FormSettings = New FrmSettings
             FormSettings.Show()
         End If
+    End Sub
+
+    Private Sub DebugMenuItemClicked(ByVal sender As Object, ByVal e As EventArgs)
+        If FormDebug Is Nothing OrElse FormDebug.IsDisposed Then FormDebug = New FrmDebug
+        FormDebug.Show()
     End Sub
 
     Private Sub ExitMenuItemClicked(ByVal sender As Object, ByVal e As EventArgs)
