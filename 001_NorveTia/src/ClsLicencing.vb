@@ -318,8 +318,9 @@ Public Sub LicenceCheck(ByVal path As String)
 
 
   Public Function LicenceEncryption(ByVal Information As String) As String
-    'Produce an MD5 digest string.
-    LicenceEncryption = System.Text.Encoding.Default.GetString(MyMD5.DigestStrToByteArray(Information))
+    'Produce an MD5 digest string, a character per byte in the ANSI code page (Encoding.Default is
+    'that code page on Windows but UTF-8 under Mono, which loses bytes).
+    LicenceEncryption = Text.Encoding.GetEncoding(CultureInfo.CurrentCulture.TextInfo.ANSICodePage).GetString(MyMD5.DigestStrToByteArray(Information))
   End Function
 
   Public Function LicenceCiphering(ByVal Key As String, ByVal Information As String) As String
@@ -327,7 +328,7 @@ Public Sub LicenceCheck(ByVal path As String)
     Dim MD5KeyStr As String
 
     'Generate byte array from MD5 digest string, then convert to a string 
-    MD5KeyStr = System.Text.Encoding.Default.GetString(MyMD5.DigestStrToByteArray(Key))
+    MD5KeyStr = Text.Encoding.GetEncoding(CultureInfo.CurrentCulture.TextInfo.ANSICodePage).GetString(MyMD5.DigestStrToByteArray(Key))
 
     'Load Key String into RC4
     MyRC4.RC4InitialiseWithKeyString(MD5KeyStr)

@@ -5,18 +5,25 @@ Imports System.Net.Sockets
 ''' which is the remote service server stand-in on 127.0.0.1:10001.
 ''' </summary>
 Public Class RelayDialTests
+    Implements IDisposable
+
     Private Const DiallerPort As Integer = 21012
-    Private Shared ReadOnly Server As New Lazy(Of RemoteServiceServer.Server)(
-        Function()
-            Dim srv As New RemoteServiceServer.Server({"user,engineer,secret",
-                                                       "dialler,000001,1,Warehouse,yes,30",
-                                                       "dialler,000002,1,Shop,yes,30"})
-            srv.Start(10001, DiallerPort)
-            Return srv
-        End Function)
+    Private ReadOnly Server As New RemoteServiceServer.Server({"user,engineer,secret",
+                                                              "dialler,000001,1,Warehouse,yes,30",
+                                                              "dialler,000002,1,Shop,yes,30"})
+
+    ''' <summary>
+    ''' Each test has the server on port 10001 to itself and frees the port when done.
+    ''' </summary>
+    Public Sub New()
+        Server.Start(10001, DiallerPort)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Server.Stop()
+    End Sub
 
     Private Shared Function MultiPortWithCentre() As PortUnderTest
-        Dim unused = Server.Value
         Global.NorveTia.My.Settings.Connections = New ArrayList From {"Centre,127.0.0.1,engineer,secret"}
         Global.NorveTia.My.Settings.ReRouteLength = 10
         Start.CurrentMode = Start.ApplicationModes.MODE_Mulit_Port

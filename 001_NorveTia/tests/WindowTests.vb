@@ -2,28 +2,6 @@
 ''' The settings and status windows, shown on the test's display.
 ''' </summary>
 Public Class WindowTests
-    ''' <summary>
-    ''' Runs action while closing each message box that it opens, and returns their texts.
-    ''' </summary>
-    Private Shared Function AnsweringMessages(action As Action) As List(Of String)
-        Dim texts As New List(Of String)
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick, Sub()
-                                   For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                       If f.GetType().Name.Contains("MessageBox") Then
-                                           ' Mono's message box draws its text itself and keeps it in a field.
-                                           texts.Add(String.Join(" ", f.GetType().GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
-                                               Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) fi.GetValue(f))))
-                                           f.Close()
-                                       End If
-                                   Next
-                               End Sub
-        timer.Start()
-        action()
-        timer.Dispose()
-        Return texts
-    End Function
-
     <Fact>
     Public Sub SettingsAreSavedAndReadBack()
         Start.CurrentMode = Start.ApplicationModes.MODE_Mulit_Port
@@ -58,7 +36,7 @@ Public Class WindowTests
         Dim form As New FrmSettings
         form.Show()
         form.DataGridView1.Rows.Add(Nothing, "127.0.0.1", "engineer", "")
-        Dim messages As List(Of String) = AnsweringMessages(Sub() form.ButtonSaveSettings.PerformClick())
+        Dim messages As List(Of String) = Dialogs.Answering(Sub() form.ButtonSaveSettings.PerformClick())
         Assert.Single(messages)
         Assert.Contains("does not have a name", messages(0))
         Assert.False(form.IsDisposed)

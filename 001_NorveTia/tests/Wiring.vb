@@ -2,6 +2,19 @@ Imports System.Reflection
 Imports System.Text
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+<Assembly: TestCollectionOrderer("NorveTia.Tests.TestOrder", "NorveTia.Tests")>
+
+''' <summary>
+''' Runs the IP loopback, which keeps port 10001 that the others need for the server stand-in, after
+''' them, and the licence expiry, which ends the window thread's dialogs, last of all.
+''' </summary>
+Public Class TestOrder
+    Implements ITestCollectionOrderer
+
+    Public Function OrderTestCollections(collections As IEnumerable(Of Xunit.Abstractions.ITestCollection)) As IEnumerable(Of Xunit.Abstractions.ITestCollection) Implements ITestCollectionOrderer.OrderTestCollections
+        Return collections.OrderBy(Function(c) If(c.DisplayName.Contains("LicenceExpiry"), 2, If(c.DisplayName.Contains("IpLoopback"), 1, 0)))
+    End Function
+End Class
 
 ''' <summary>
 ''' Joins an AT to Start's own handlers, as Start.Main does for each port it finds, and collects
@@ -51,5 +64,63 @@ Public Class PortUnderTest
             End If
             Threading.Thread.Sleep(20)
         Loop
+    End Function
+End Class
+
+''' <summary>
+''' Runs an action on the test's window thread while answering the dialogs it opens: each message
+''' box is closed and its text recorded, the EULA is accepted or declined, the licence entry is
+''' cancelled. Returns what was answered, in order.
+''' </summary>
+Public Class Dialogs
+    Public Shared Function Answering(action As Action, Optional acceptEula As Boolean = False) As List(Of String)
+        Dim answered As New List(Of String)
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick,
+            Sub()
+                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                    If TypeOf f Is FrmEULA AndAlso f.Visible Then
+                        answered.Add("EULA")
+                        If acceptEula Then CType(f, FrmEULA).ButtonAccept.PerformClick() Else CType(f, FrmEULA).ButtonDecline.PerformClick()
+                    ElseIf TypeOf f Is FrmLicenceEntry AndAlso f.Visible Then
+                        answered.Add("Licence entry")
+                        f.DialogResult = DialogResult.Cancel
+                    ElseIf f.GetType().Name.Contains("MessageBox") Then
+                        ' Mono's message box draws its text itself and keeps it in a field.
+                        answered.Add(String.Join(" ", f.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance).
+                                         Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) fi.GetValue(f))))
+                        f.Close()
+                    End If
+                Next
+            End Sub
+        timer.Start()
+        action()
+        timer.Dispose()
+        Return answered
+    End Function
+
+    ''' <summary>
+    ''' Pumps the window thread until condition holds or the time runs out.
+    ''' </summary>
+    Public Shared Function WaitFor(condition As Func(Of Boolean), Optional timeoutMs As Integer = 8000) As Boolean
+        Dim until As Date = Now.AddMilliseconds(timeoutMs)
+        While Not condition()
+            If Now > until Then Return False
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' A shown Form1 whose Load, and so its licence gate, has been taken off: a test begins behind the gate.
+    ''' </summary>
+    Public Shared Function Form1BehindGate(port As AT) As Form1
+        Dim form As New Form1(port)
+        Dim load As [Delegate] = [Delegate].CreateDelegate(GetType(EventHandler), form,
+                                    GetType(Form1).GetMethod("Form1_Load", BindingFlags.NonPublic Or BindingFlags.Instance))
+        GetType(Form).GetEvent("Load").RemoveEventHandler(form, load)
+        form.Show()
+        Return form
     End Function
 End Class

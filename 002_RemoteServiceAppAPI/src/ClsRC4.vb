@@ -14,10 +14,13 @@ Public Class ClsRC4
         RC4Initialise(key)
     End Sub
 
+    ''' <summary>
+    ''' Takes each character's ANSI code as a key byte.
+    ''' </summary>
     Public Sub RC4InitialiseWithKeyString(key As String)
         Dim keyBytes(Len(key) - 1) As Byte
         For n As Integer = 0 To keyBytes.Length - 1
-            keyBytes(n) = CByte(AscW(key(n)) And &HFF)
+            keyBytes(n) = CByte(Asc(key(n)))
         Next
         RC4Initialise(If(keyBytes.Length > 0, keyBytes, New Byte() {0}))
     End Sub
@@ -57,12 +60,12 @@ Public Class ClsRC4
     End Function
 
     ''' <summary>
-    ''' Ciphers each character's code; applying it again with the same key restores the string.
+    ''' Ciphers each character's ANSI code; applying it again with the same key restores the string.
     ''' </summary>
     Public Function RC4CipherString(data As String) As String
         Dim result As New System.Text.StringBuilder(Len(data))
         For n As Integer = 0 To Len(data) - 1
-            result.Append(ChrW(AscW(data(n)) Xor NextByte()))
+            result.Append(Chr(Asc(data(n)) Xor NextByte()))
         Next
         Return result.ToString()
     End Function

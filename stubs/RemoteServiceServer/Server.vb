@@ -19,6 +19,7 @@ Public Class Server
     Private Arrived As New Dictionary(Of String, Socket)
     Private ClientListener As TcpListener
     Private DiallerListener As TcpListener
+    Private ReadOnly Rsa As New System.Security.Cryptography.RSACryptoServiceProvider(1024)
 
     ''' <summary>
     ''' Lines "user,name,password[,code]" and "dialler,account,group,description,yes|no,seconds"; # starts a comment.
@@ -126,14 +127,15 @@ Public Class Server
                 ie = link.ReadElement()
             Loop Until ie.Type = EnumInformationElementTypes.UMID
 
-            Using rsa As New System.Security.Cryptography.RSACryptoServiceProvider(1024)
-                link.Send(EnumInformationElementTypes.PublicKey, Text.Encoding.ASCII.GetBytes(rsa.ToXmlString(False)))
-                ie = link.ReadElement()
-                If ie.Type <> EnumInformationElementTypes.EncriptionKey Then Exit Try
-                Dim key As Byte() = rsa.Decrypt(ie.Payload, True)
-                link.Rx = New ClsRC4(key)
-                link.Tx = New ClsRC4(key)
-            End Using
+            link.Send(EnumInformationElementTypes.PublicKey, Text.Encoding.ASCII.GetBytes(Rsa.ToXmlString(False)))
+            ie = link.ReadElement()
+            If ie.Type <> EnumInformationElementTypes.EncriptionKey Then Exit Try
+            Dim key As Byte()
+            SyncLock Rsa
+                key = Rsa.Decrypt(ie.Payload, True)
+            End SyncLock
+            link.Rx = New ClsRC4(key)
+            link.Tx = New ClsRC4(key)
 
             Dim userName As String = "", user As String() = Nothing
             Dim authenticated As Boolean = False
