@@ -4,6 +4,8 @@ set -u
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 dotnet build RemoteServiceApp.sln -nologo -v quiet || exit 1
+# Lets Mono's SerialPort set DTR and RTS on the modem stand-in's pty (stubs/PtyModemLines).
+export LD_PRELOAD=$PWD/001_NorveTia/src/bin/Debug/net48/libptymodemlines.so
 packages=$(dotnet nuget locals global-packages --list | sed 's/^global-packages: *//')
 runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 passed=0; failed=0

@@ -20,5 +20,5 @@ mono stubs/ErrorReportService/bin/Debug/net48/ErrorReportService.exe 18080 error
 pids="$pids $!"
 export http_proxy=http://127.0.0.1:18080/
 sleep 2
-mono "$bin/NorveTia.exe"
+LD_PRELOAD=$PWD/$bin/libptymodemlines.so mono "$bin/NorveTia.exe"
 kill $pids

@@ -68,8 +68,26 @@ Public Class OutboundModem
         Try
             ComPort.Open()
             state = OutBoundModemState.Uninitialized
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then
+                Dim Watcher As New Threading.Thread(AddressOf WatchForData) With {.IsBackground = True}
+                Watcher.Start()
+            End If
         Catch ex As Exception
             state = OutBoundModemState.Failed
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Mono's SerialPort never raises DataReceived, so under Mono this thread hands received bytes
+    ''' to SerialDataReceived while the port is open.
+    ''' </summary>
+    Private Sub WatchForData()
+        Try
+            While ComPort.IsOpen
+                If ComPort.BytesToRead > 0 Then SerialDataReceived(ComPort, Nothing)
+                Threading.Thread.Sleep(20)
+            End While
+        Catch ex As Exception
         End Try
     End Sub
 

@@ -36,7 +36,10 @@ Public Class PortUnderTest
         Port.GetType().GetEvent("Dissconnect").AddEventHandler(Port, StartHandler(GetType(AT.DissconnectEventHandler), "AtDissconnect"))
     End Sub
 
-    Private Shared Function StartHandler(type As Type, name As String) As [Delegate]
+    ''' <summary>
+    ''' One of Start's own event handlers, for joining parts as Start.Main does.
+    ''' </summary>
+    Public Shared Function StartHandler(type As Type, name As String) As [Delegate]
         Return [Delegate].CreateDelegate(type, GetType(Start).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Static))
     End Function
 
@@ -123,4 +126,63 @@ Public Class Dialogs
         form.Show()
         Return form
     End Function
+End Class
+
+''' <summary>
+''' An RSAPipe server that Start's driver connection is joined to; collects the text that the
+''' driver is asked to write to the ports.
+''' </summary>
+Public Class DriverPipe
+    Implements IDisposable
+    Private ReadOnly Server As New IO.Pipes.NamedPipeServerStream("RSAPipe", IO.Pipes.PipeDirection.InOut, 1,
+                                                                  IO.Pipes.PipeTransmissionMode.Byte, IO.Pipes.PipeOptions.Asynchronous)
+    Private ReadOnly Written As New StringBuilder
+
+    Public Sub New()
+        Dim comm As New ClsDriverComm
+        Dim connecting As Threading.Tasks.Task = Threading.Tasks.Task.Run(Sub() comm.init())
+        Server.WaitForConnection()
+        connecting.Wait()
+        GetType(Start).GetField("DriverComms", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, comm)
+        Dim reader As New Threading.Thread(
+            Sub()
+                Dim frame(138) As Byte
+                Try
+                    Do
+                        Dim got As Integer = 0
+                        While got < frame.Length
+                            Dim n As Integer = Server.Read(frame, got, frame.Length - got)
+                            If n = 0 Then Exit Do
+                            got += n
+                        End While
+                        SyncLock Written
+                            Written.Append(Encoding.ASCII.GetString(frame, 4, frame(2)))
+                        End SyncLock
+                    Loop
+                Catch ex As Exception
+                End Try
+            End Sub) With {.IsBackground = True}
+        reader.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Waits until the ports have been sent text containing expected, then returns it all and clears it.
+    ''' </summary>
+    Public Function Text(expected As String, Optional timeoutMs As Integer = 8000) As String
+        Dim until As Date = Now.AddMilliseconds(timeoutMs)
+        Do
+            SyncLock Written
+                If Written.ToString().Contains(expected) OrElse Now > until Then
+                    Dim all As String = Written.ToString()
+                    Written.Clear()
+                    Return all
+                End If
+            End SyncLock
+            Threading.Thread.Sleep(20)
+        Loop
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Server.Dispose()
+    End Sub
 End Class

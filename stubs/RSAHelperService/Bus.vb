@@ -6,7 +6,6 @@
 ' the port. The pid and the PnP list are written to /tmp/brarozo-bus.
 ' Usage: RSAHelperService.exe [port count]   (default: the PortCount registry value, else 1)
 Imports System.IO.Pipes
-Imports System.Runtime.InteropServices
 Imports System.Threading
 
 Module Bus
@@ -14,38 +13,6 @@ Module Bus
     Const FrameInSize As Integer = 141   ' what ClsDriverComm reads
     Const FrameOutSize As Integer = 139  ' what ClsDriverComm writes
     Const DataIn As Byte = 0, StateIn As Byte = 1, ControlIn As Byte = 2, DataOut As Byte = 3
-
-    <DllImport("libc", SetLastError:=True)> Private Function open(path As String, flags As Integer) As Integer
-    End Function
-    <DllImport("libc")> Private Function grantpt(fd As Integer) As Integer
-    End Function
-    <DllImport("libc")> Private Function unlockpt(fd As Integer) As Integer
-    End Function
-    <DllImport("libc")> Private Function ptsname(fd As Integer) As IntPtr
-    End Function
-    <DllImport("libc")> Private Function close(fd As Integer) As Integer
-    End Function
-    <DllImport("libc")> Private Function read(fd As Integer, buf As Byte(), count As IntPtr) As IntPtr
-    End Function
-    <DllImport("libc")> Private Function write(fd As Integer, buf As Byte(), count As IntPtr) As IntPtr
-    End Function
-    <DllImport("libc")> Private Function poll(fds As Short(), nfds As UInteger, timeout As Integer) As Integer
-    End Function
-    <DllImport("libc")> Private Function tcgetattr(fd As Integer, termios As Byte()) As Integer
-    End Function
-    <DllImport("libc")> Private Function tcsetattr(fd As Integer, action As Integer, termios As Byte()) As Integer
-    End Function
-    <DllImport("libc")> Private Sub cfmakeraw(termios As Byte())
-    End Sub
-    <DllImport("libc")> Private Function cfgetospeed(termios As Byte()) As UInteger
-    End Function
-    <DllImport("libc")> Private Function symlink(target As String, link As String) As Integer
-    End Function
-    <DllImport("libc")> Private Function unlink(path As String) As Integer
-    End Function
-
-    Const O_RDWR As Integer = 2, O_NOCTTY As Integer = &H100
-    Const POLLIN As Short = 1, POLLHUP As Short = &H10
 
     Private Class Port
         Public Index As Byte
@@ -87,27 +54,13 @@ Module Bus
     End Sub
 
     Private Function OpenPort(index As Byte) As Port
-        Dim master As Integer = open("/dev/ptmx", O_RDWR Or O_NOCTTY)
-        grantpt(master)
-        unlockpt(master)
-        Dim slaveName As String = Marshal.PtrToStringAnsi(ptsname(master))
-        ' Raw mode, so the port neither echoes nor translates what is written to it; closing the
-        ' slave again leaves the port closed (DTR clear) until a program opens it.
-        Dim slave As Integer = open(slaveName, O_RDWR Or O_NOCTTY)
-        Dim termios(255) As Byte
-        tcgetattr(slave, termios)
-        cfmakeraw(termios)
-        tcsetattr(slave, 0, termios)
-        close(slave)
         Dim link As String = "/dev/ttySCOM" & index
-        unlink(link)
-        symlink(slaveName, link)
-        Return New Port With {.Index = index, .Master = master, .Link = link}
+        Return New Port With {.Index = index, .Master = Pty.OpenLinked(link), .Link = link}
     End Function
 
     Private Sub CleanUp()
         For Each p As Port In Ports
-            unlink(p.Link)
+            Pty.Unlink(p.Link)
         Next
         IO.File.Delete(BusFolder & "/pnp.txt")
         IO.File.Delete(BusFolder & "/RSAHelperService.pid")
@@ -117,28 +70,20 @@ Module Bus
     ''' Watches one port: typed bytes, the port being opened or closed, and its speed.
     ''' </summary>
     Private Sub Monitor(p As Port)
-        Dim fds As Short() = New Short(3) {}
         Dim buf(FrameInSize - 5) As Byte
-        Dim termios(255) As Byte
         Do
-            fds(0) = CShort(p.Master And &HFFFF) : fds(1) = CShort(p.Master >> 16)
-            fds(2) = POLLIN : fds(3) = 0
-            poll(fds, 1, 200)
-            Dim opened As Boolean = (fds(3) And POLLHUP) = 0
+            Dim events As Short = Pty.Wait(p.Master, 200)
+            Dim opened As Boolean = (events And Pty.POLLHUP) = 0
             If opened <> p.Opened Then
                 p.Opened = opened
                 SendFrame(p.Index, ControlIn, BitConverter.GetBytes(CUShort(If(opened, 1, 0))))
             End If
-            If opened Then
-                tcgetattr(p.Master, termios)
-                Dim baud As Integer = SpeedOf(cfgetospeed(termios))
-                If baud <> p.Baud Then
-                    p.Baud = baud
-                    SendFrame(p.Index, StateIn, BitConverter.GetBytes(baud))
-                End If
+            If opened AndAlso Pty.Baud(p.Master) <> p.Baud Then
+                p.Baud = Pty.Baud(p.Master)
+                SendFrame(p.Index, StateIn, BitConverter.GetBytes(p.Baud))
             End If
-            If (fds(3) And POLLIN) <> 0 Then
-                Dim n As Integer = read(p.Master, buf, New IntPtr(buf.Length)).ToInt32()
+            If (events And Pty.POLLIN) <> 0 Then
+                Dim n As Integer = Pty.Read(p.Master, buf)
                 If n > 0 Then
                     Dim data(n - 1) As Byte
                     Array.Copy(buf, data, n)
@@ -149,14 +94,6 @@ Module Bus
             End If
         Loop
     End Sub
-
-    Private Function SpeedOf(code As UInteger) As Integer
-        Dim low As Integer() = {0, 50, 75, 110, 134, 150, 200, 300, 600, 1200, 1800, 2400, 4800, 9600, 19200, 38400}
-        Dim high As Integer() = {0, 57600, 115200, 230400, 460800, 500000, 576000, 921600}
-        If code < 16 Then Return low(CInt(code))
-        If (code And &H1000UI) <> 0 AndAlso (code And &HFFFUI) < high.Length Then Return high(CInt(code And &HFFFUI))
-        Return 0
-    End Function
 
     Private Sub SendFrame(index As Byte, type As Byte, payload As Byte())
         Dim frame(FrameInSize - 1) As Byte
@@ -200,7 +137,7 @@ Module Bus
                     If port IsNot Nothing AndAlso frame(1) = DataOut Then
                         Dim data(frame(2) - 1) As Byte
                         Array.Copy(frame, 4, data, 0, frame(2))
-                        write(port.Master, data, New IntPtr(data.Length))
+                        Pty.Write(port.Master, data)
                     End If
                 Loop
             Catch ex As IO.IOException
