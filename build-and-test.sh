@@ -10,7 +10,7 @@ packages=$(dotnet nuget locals global-packages --list | sed 's/^global-packages:
 runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 passed=0; failed=0
 for dll in */tests/bin/Debug/net48/*.Tests.dll; do
-  out=$(cd "$(dirname "$dll")" && timeout 900 mono "$runner" "$(basename "$dll")" 2>&1)
+  out=$(cd "$(dirname "$dll")" && timeout 900 mono "$runner" "$(basename "$dll")" -noshadow 2>&1)
   echo "$out"
   summary=$(grep -oE "Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+" <<<"$out" | tail -1)
   if [ -z "$summary" ]; then failed=$((failed + 1)); continue; fi
