@@ -13,7 +13,7 @@ Public Class ClsRegistry
         Dim FileNumber As Integer = FreeFile()
         FileOpen(FileNumber, RegistryFile, OpenMode.Binary)
         Do While Not EOF(FileNumber) And ClsGeneral.RegistryTotalNumber < ClsGeneral.REGISTRY_MAX_NUM
-            Dim Entry As ClsGeneral.udtRegistryInformation
+            Dim Entry As New ClsGeneral.udtRegistryInformation
             FileGet(FileNumber, Entry)
             ClsGeneral.RegistryTotalNumber += 1
             ClsGeneral.CurrentRegistry(ClsGeneral.RegistryTotalNumber) = Entry
