@@ -83,6 +83,21 @@ Public Class RelayDialTests
     End Sub
 
     <Fact>
+    Public Sub DtrDropHangsUpAfterTwoSeconds()
+        Dim p As PortUnderTest = MultiPortWithCentre()
+        p.Type("ATD000001" & vbCr)
+        Using dialler As TcpClient = DiallerArrives("000001")
+            p.Reply("CONNECT" & vbCrLf)
+            Dim dtrChanged As Reflection.MethodInfo = GetType(Start).GetMethod("DtrChangedState", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+            dtrChanged.Invoke(Nothing, {p.Port.PortIdx, False})
+            Threading.Thread.Sleep(1000)
+            Assert.Equal(AT.AT_STATE.DATA, p.Port.AtState)
+            Assert.Equal("", ReadText(dialler))
+        End Using
+        Assert.Equal(AT.AT_STATE.IDLE, p.Port.AtState)
+    End Sub
+
+    <Fact>
     Public Sub FailedDialGivesNoCarrier()
         Dim p As PortUnderTest = MultiPortWithCentre()
         p.Type("ATD999999" & vbCr)

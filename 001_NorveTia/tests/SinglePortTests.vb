@@ -63,6 +63,20 @@ Public Class SinglePortTests
     End Sub
 
     <Fact>
+    Public Sub DialAtThePortOpensTheWindowOnThatAccount()
+        Start.CurrentMode = Start.ApplicationModes.MODE_Single_port
+        Dim p As New PortUnderTest
+        Dim form As Form1 = Dialogs.Form1BehindGate(p.Port)
+        form.Hide()
+        GetType(Start).GetField("FormRSA", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, form)
+        p.Type("ATD000001" & vbCr)
+        Assert.True(form.Visible)
+        Assert.Equal("000001", form.DesiredAccount)
+        form.CloseingApplication = True
+        form.Close()
+    End Sub
+
+    <Fact>
     Public Sub AuthenticatorCodeStep()
         Dim form As Form1 = LoggingIn("twofactor")
         Assert.True(Dialogs.WaitFor(Function() form.GuiStep = EnumGuiSteps.Authenticator))

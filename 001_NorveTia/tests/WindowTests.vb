@@ -44,6 +44,18 @@ Public Class WindowTests
     End Sub
 
     <Fact>
+    Public Sub DebugWindowShowsTheAtTrace()
+        Dim trace As New FrmDebug
+        trace.Show()
+        Dim p As New PortUnderTest
+        p.Type("ATE1" & vbCr)
+        Assert.Contains(trace.ListBoxTrace.Items.Cast(Of String)(), Function(line) line.EndsWith("Process AT CMD> E1"))
+        trace.Close()
+        p.Type("AT" & vbCr)
+        Assert.False(trace.ListBoxTrace.Items.Cast(Of String)().Any(Function(line) line.EndsWith("Process AT CMD> ")))
+    End Sub
+
+    <Fact>
     Public Sub StatusWindowListsEachPort()
         Dim idle As New AT With {.PortFriendlyName = "BRAROZO Remote Service Port (COM1)"}
         Dim dialling As New AT With {.PortFriendlyName = "BRAROZO Remote Service Port (COM2)", .AccountNameRequested = "000001-0",
