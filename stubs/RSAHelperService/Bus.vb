@@ -78,9 +78,10 @@ Module Bus
                 p.Opened = opened
                 SendFrame(p.Index, ControlIn, BitConverter.GetBytes(CUShort(If(opened, 1, 0))))
             End If
-            If opened AndAlso Pty.Baud(p.Master) <> p.Baud Then
-                p.Baud = Pty.Baud(p.Master)
-                SendFrame(p.Index, StateIn, BitConverter.GetBytes(p.Baud))
+            Dim baud As Integer = If(opened, Pty.Baud(p.Master), p.Baud)
+            If baud <> p.Baud Then
+                p.Baud = baud
+                SendFrame(p.Index, StateIn, BitConverter.GetBytes(baud))
             End If
             If (events And Pty.POLLIN) <> 0 Then
                 Dim n As Integer = Pty.Read(p.Master, buf)
