@@ -118,7 +118,7 @@ Namespace OffLine.Installer
         Try
             ' Launch failures are ignored so they cannot fail an install that has already
             ' committed.
-            System.Diagnostics.Process.Start(Directory.GetParent(Context.Parameters("assemblypath")).ToString & "\NorveTia.exe")
+            System.Diagnostics.Process.Start(Path.Combine(Directory.GetParent(Context.Parameters("assemblypath")).ToString, "NorveTia.exe"))
         Catch
         End Try
 
