@@ -1022,6 +1022,7 @@ Public Class AT
                 'pretend we set it to a  mode
                 AtResult = AT_RESULT.OK
                 RemoveFromCommandBuff(8)
+                ReadDecimal()
             End If
         Else
             RemoveFromCommandBuff(CShort(CommandBuffer.Length))

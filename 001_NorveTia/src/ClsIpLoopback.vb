@@ -31,7 +31,7 @@ Public Class ClsIpLoopback
             Dim account As String = CType(IpOctet(1), Integer).ToString("d2") & CType(IpOctet(2), Integer).ToString("d2") & CType(IpOctet(3), Integer).ToString("d2")
 
             'Search instance of Form1
-            Dim mainForm As Form1 = CType(Application.OpenForms("Form1"), Form1)
+            Dim mainForm As Form1 = Application.OpenForms.OfType(Of Form1)().LastOrDefault(Function(f) Not f.IsDisposed)
 
             If mainForm.Visible = False Then
                 mainForm.ThreadSafeShowWindow()

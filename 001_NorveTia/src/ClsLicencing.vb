@@ -1065,7 +1065,7 @@ Public Sub LicenceCheck(ByVal path As String)
 
       Dim Tempref As Form1
 
-      Tempref = CType(Application.OpenForms("Form1"), Form1)
+      Tempref = Application.OpenForms.OfType(Of Form1)().LastOrDefault(Function(f) Not f.IsDisposed)
 
       Tempref.Close()
       Tempref.Dispose()

@@ -35,7 +35,7 @@ Public Class FrmLicenceEntry
         PanelManualentry.Visible = False
         PanelWebLicence.Visible = False
         PanelLicenceInfo.Visible = True
-        Dim Form1 As Form1 = System.Windows.Forms.Application.OpenForms("Form1")
+        Dim Form1 As Form1 = System.Windows.Forms.Application.OpenForms.OfType(Of Form1)().LastOrDefault(Function(f) Not f.IsDisposed)
         Dim Key As String = Form1.Licencing.CurrentLicence.EncodedKey
         If Key <> "" Then
             TextBox1.Text = Key.Substring(0, 4) + "-" + Key.Substring(4, 4) + "-" + Key.Substring(8, 4) + "-" + Key.Substring(12, 4) + "-" + Key.Substring(16, 4)
@@ -94,7 +94,7 @@ Public Class FrmLicenceEntry
     End Sub
 
     Private Sub SetLicence(ByVal Licence As String)
-        Dim Form1 As Form1 = System.Windows.Forms.Application.OpenForms("Form1")
+        Dim Form1 As Form1 = System.Windows.Forms.Application.OpenForms.OfType(Of Form1)().LastOrDefault(Function(f) Not f.IsDisposed)
         Form1.Licencing.cmdEnterLicenceKeyClick(Licence, "licenceuser")
         If Form1.Licencing.CurrentLicence.StatusMS <> "LicenceAbsent" And Form1.Licencing.CurrentLicence.StatusMS <> "LicenceExpired" And Form1.Licencing.CurrentLicence.StatusMS <> "LicenceInvalid" Then
             Form1.Licencing.SaveNewLicenceKey(CStr(Form1.GetProgramDataPath()))

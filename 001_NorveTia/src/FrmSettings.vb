@@ -92,9 +92,6 @@ Public Class FrmSettings
 
         'Set Last column non-sortable
         Me.DataGridView1.Columns(3).SortMode = DataGridViewColumnSortMode.NotSortable
-        'Hide Modems if outbound not selected
-        Me.PanelOutboundModemTitle.Hide()
-        Me.DataGridViewModems.Hide()
 
         'Load Database Names
         If My.Settings.Connections Is Nothing Then

@@ -24,7 +24,9 @@ Public Class AtCommandTests
         ' E1 after the error was not carried out, so echo stays off.
         p.Type("AT&D2&K3+FCLASS=?" & vbCr)
         Assert.Equal(vbCrLf & "(0,1,8)" & vbCrLf & vbCrLf & "OK" & vbCrLf, p.Reply("OK" & vbCrLf))
-        p.Type("AT" & vbCr & "AT" & vbCr)
+        ' +FCLASS=<n> takes its value, so the next line gets its own result (typed aside, as a value
+        ' left unread would keep the parser looping).
+        Threading.Tasks.Task.Run(Sub() p.Type("AT+FCLASS=0" & vbCr & "AT+MS=V34" & vbCr))
         Assert.Equal(vbCrLf & "OK" & vbCrLf & vbCrLf & "OK" & vbCrLf, p.Reply("OK" & vbCrLf & vbCrLf & "OK" & vbCrLf))
     End Sub
 End Class

@@ -15,10 +15,16 @@ Public Class LicenceTests
     End Function
 
     <Fact>
-    Public Sub DecliningTheEulaDisposesTheWindow()
-        Dim form As Form1 = FirstRun()
-        Assert.Equal({"EULA"}, Dialogs.Answering(Sub() form.Initalize()))
-        Assert.True(form.IsDisposed)
+    Public Sub DecliningTheEulaDisposesTheWindowAndTheNextOneReadsItsOwnLicence()
+        FirstRun().Dispose()
+        Dim declined As New Form1(New AT)
+        Assert.Equal({"EULA"}, Dialogs.Answering(Sub() declined.Show()))
+        Assert.True(declined.IsDisposed)
+
+        ' A tray click makes a new Form1 in the same process; the licence entry reads that one.
+        Dim accepted As New Form1(New AT)
+        Assert.Equal({"EULA", "Licence entry"}, Dialogs.Answering(Sub() accepted.Show(), acceptEula:=True))
+        Assert.Equal("Absent", Dialogs.LicenceStatus)
     End Sub
 
     <Fact>

@@ -9,6 +9,7 @@ Public Class WindowTests
         Global.NorveTia.My.Settings.Modems = New ArrayList
         Dim form As New FrmSettings
         form.Show()
+        Assert.True(form.DataGridViewModems.Visible)
         form.CheckBoxAutoLogin.Checked = True
         form.TextBoxForwardLength.Text = "7"
         Dim row As Integer = form.DataGridView1.Rows.Add("Centre", "127.0.0.1:10005", "engineer", "******")
@@ -18,6 +19,7 @@ Public Class WindowTests
         Assert.True(form.IsDisposed)
 
         Assert.Equal({"Centre,127.0.0.1:10005,engineer,secret"}, Global.NorveTia.My.Settings.Connections.Cast(Of String)())
+        Assert.Equal({"/dev/ttyMODEM0,9600,E0V1"}, Global.NorveTia.My.Settings.Modems.Cast(Of String)())
         Global.NorveTia.My.Settings.Reload()
         Dim again As New FrmSettings
         again.Show()
@@ -26,7 +28,7 @@ Public Class WindowTests
         Dim cells As DataGridViewCellCollection = again.DataGridView1.Rows(0).Cells
         Assert.Equal({"Centre", "127.0.0.1:10005", "engineer", "******"}, {cells(0).Value, cells(1).Value, cells(2).Value, cells(3).Value})
         Assert.Equal("secret", cells(3).Tag)
-        Assert.Equal("/dev/ttyMODEM0", again.DataGridViewModems.Rows(0).Cells(0).Value)
+        Assert.Equal({"/dev/ttyMODEM0", "9600", "E0V1"}, again.DataGridViewModems.Rows(0).Cells.Cast(Of DataGridViewCell)().Select(Function(c) c.Value))
         again.Close()
     End Sub
 
@@ -35,6 +37,7 @@ Public Class WindowTests
         Start.CurrentMode = Start.ApplicationModes.MODE_Single_port
         Dim form As New FrmSettings
         form.Show()
+        Assert.False(form.DataGridViewModems.Visible)
         form.DataGridView1.Rows.Add(Nothing, "127.0.0.1", "engineer", "")
         Dim messages As List(Of String) = Dialogs.Answering(Sub() form.ButtonSaveSettings.PerformClick())
         Assert.Single(messages)

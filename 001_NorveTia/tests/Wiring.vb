@@ -76,6 +76,11 @@ End Class
 ''' cancelled. Returns what was answered, in order.
 ''' </summary>
 Public Class Dialogs
+    ''' <summary>
+    ''' The status that the last licence entry answered showed.
+    ''' </summary>
+    Public Shared LicenceStatus As String
+
     Public Shared Function Answering(action As Action, Optional acceptEula As Boolean = False) As List(Of String)
         Dim answered As New List(Of String)
         Dim timer As New Timer With {.Interval = 100}
@@ -87,6 +92,7 @@ Public Class Dialogs
                         If acceptEula Then CType(f, FrmEULA).ButtonAccept.PerformClick() Else CType(f, FrmEULA).ButtonDecline.PerformClick()
                     ElseIf TypeOf f Is FrmLicenceEntry AndAlso f.Visible Then
                         answered.Add("Licence entry")
+                        LicenceStatus = CType(f, FrmLicenceEntry).LabelStatus.Text
                         f.DialogResult = DialogResult.Cancel
                     ElseIf f.GetType().Name.Contains("MessageBox") Then
                         ' Mono's message box draws its text itself and keeps it in a field.
