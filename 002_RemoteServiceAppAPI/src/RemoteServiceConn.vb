@@ -107,7 +107,7 @@ Public Class RemoteServiceConn
         LinkEncrypted = False
         ClientState = ClientState.WaitingForConnectionData
         ProxyEP = New System.Net.IPEndPoint(IP, port)
-        ProxySocket = New System.Net.Sockets.Socket(System.Net.Sockets.AddressFamily.InterNetwork, System.Net.Sockets.SocketType.Stream, _
+        ProxySocket = New System.Net.Sockets.Socket(IP.AddressFamily, System.Net.Sockets.SocketType.Stream, _
                                          System.Net.Sockets.ProtocolType.Tcp)
         ProxySocket.BeginConnect(ProxyEP, AddressOf ConnectCallback, Me)
 
@@ -116,8 +116,11 @@ Public Class RemoteServiceConn
 
     Public Sub BeginConnect(IP As System.Net.IPAddress, Optional port As Int16 = 10001)
 
+        MyLastError = LastError.NONE
+        LinkEncrypted = False
+        ClientState = ClientState.WaitingForConnectionData
         ProxyEP = New System.Net.IPEndPoint(IP, port)
-        ProxySocket = New System.Net.Sockets.Socket(System.Net.Sockets.AddressFamily.InterNetwork, System.Net.Sockets.SocketType.Stream, _
+        ProxySocket = New System.Net.Sockets.Socket(IP.AddressFamily, System.Net.Sockets.SocketType.Stream, _
                                          System.Net.Sockets.ProtocolType.Tcp)
         ProxySocket.BeginConnect(ProxyEP, AddressOf ConnectCallback, Me)
 
@@ -368,6 +371,7 @@ Public Class RemoteServiceConn
                 Else
                     handler.Shutdown(Net.Sockets.SocketShutdown.Both)
                     handler.Disconnect(False)
+                    handler.Close()
                     Me_obj.RaiseDissconnect()
                 End If
             End If
@@ -389,12 +393,14 @@ Public Class RemoteServiceConn
         MyLastError = LastError.NONE
         ClientState = ClientState.WaitingForConnectionData
         ProxyEP = New System.Net.IPEndPoint(IP, Port)
-        ProxySocket = New System.Net.Sockets.Socket(Net.Sockets.AddressFamily.InterNetwork, System.Net.Sockets.SocketType.Stream, _
+        If ProxySocket IsNot Nothing Then ProxySocket.Close()
+        ProxySocket = New System.Net.Sockets.Socket(IP.AddressFamily, System.Net.Sockets.SocketType.Stream, _
                                          Net.Sockets.ProtocolType.Tcp)
 
         Try
             ProxySocket.Connect(ProxyEP)
         Catch ex As Exception
+            ProxySocket.Close()
             MyLastError = LastError.CONNECTION_FAILED ' unable to connect.....dialler may be dead?
             Return False
         End Try
@@ -557,9 +563,9 @@ Public Class RemoteServiceConn
 
         '   now process untill all data parsed
         For count As Int32 = 0 To Data.Length - 1
-            Dim PayloadLength As Byte = Data(count + 1)
+            Dim PayloadLength As Byte = If(count + 1 < Data.Length, Data(count + 1), 0)
             Dim TempBuffer(PayloadLength + 1) As Byte
-            If (Data.Length - count) >= PayloadLength + 2 Then
+            If count + 1 < Data.Length AndAlso (Data.Length - count) >= PayloadLength + 2 Then
                 Array.Copy(Data, count, TempBuffer, 0, PayloadLength + 2)
                 Dim ie As ClsInformationElement = New ClsInformationElement(TempBuffer)
                 LastResponse = ie.Type
@@ -647,7 +653,7 @@ Public Class RemoteServiceConn
         Dim temp As Byte() = System.Text.Encoding.ASCII.GetBytes(AccountName)
         Dim temp1 As Byte() = BitConverter.GetBytes(GroupNumber)
         Dim text As Byte() = New Byte(33) {}
-        Array.Copy(temp, 0, text, 0, temp.Length)
+        Array.Copy(temp, 0, text, 0, Math.Min(temp.Length, 32))
         Array.Copy(temp1, 0, text, 32, 2)
         Dim tx As New ClsInformationElement(EnumInformationElementTypes.DesiredAccountandGroup, text)
 

@@ -41,6 +41,24 @@ Public Class RemoteServiceConnTests
     End Sub
 
     <Fact>
+    Public Sub ConnectReachesAServerOnIPv6()
+        Dim listener As New TcpListener(IPAddress.IPv6Loopback, 21004)
+        listener.Start()
+        Tasks.Task.Run(
+            Sub()
+                Using s As Socket = listener.AcceptSocket(), rsa As New System.Security.Cryptography.RSACryptoServiceProvider(1024)
+                    s.Receive(New Byte(1023) {})
+                    s.Send(New ClsInformationElement(EnumInformationElementTypes.PublicKey, Text.Encoding.ASCII.GetBytes(rsa.ToXmlString(False))).GetMessage())
+                    s.Receive(New Byte(1023) {})
+                End Using
+            End Sub)
+        Dim conn As New RemoteServiceConn
+        Assert.True(conn.Connect("::1", 21004))
+        conn.Disconnect()
+        listener.Stop()
+    End Sub
+
+    <Fact>
     Public Sub WrongPasswordFailsAndSetsLastError()
         Dim unused = ServerStarted.Value
         Dim conn As New RemoteServiceConn
@@ -142,6 +160,19 @@ Public Class RemoteServiceConnTests
                 Assert.True(events.TryTake(ev, 5000))
             Loop Until ev = "status CONNECTED"
         End Using
+        conn.Disconnect()
+
+        ' Connecting again after that encrypted session makes a new key exchange.
+        conn.BeginConnect(IPAddress.Loopback, ClientPort)
+        Do
+            Assert.True(events.TryTake(ev, 5000))
+        Loop Until ev.StartsWith("connect")
+        Assert.Equal("connect True", ev)
+        conn.BeginAuthenticateBasic("engineer", "secret")
+        Do
+            Assert.True(events.TryTake(ev, 5000))
+        Loop Until ev.StartsWith("auth")
+        Assert.Equal("auth Pass", ev)
         conn.Disconnect()
     End Sub
 
