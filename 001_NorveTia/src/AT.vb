@@ -135,7 +135,7 @@ Public Class AT
     End Sub
 
     ''' <summary>
-    ''' A relay dial always clears ModemDial so data mode goes to the relay.
+    ''' A relay dial, or a direct IP dial, always clears ModemDial so data mode goes to the relay.
     ''' </summary>
     Private Sub RaiseRsaDial(ByVal AccountName As String, ByVal GroupNumber As Integer)
         ModemDial = False
@@ -143,6 +143,7 @@ Public Class AT
     End Sub
 
     Private Sub RaiseDirectIpDial(ByVal IP As Net.IPAddress, Optional ByVal Port As Integer = 10001)
+        ModemDial = False
         RaiseEvent DirectIpDial(PortIdx, IP, Port)
     End Sub
 
@@ -275,13 +276,20 @@ Public Class AT
         ' Example: account "Demo" and group "2" give "Demo-2".
         AccountNameRequested = AccountName & "-" & GroupNumber.ToString
 
+        ' The previous relay connection is unhooked and closed first.
+        If RsaComms IsNot Nothing Then
+            RemoveHandler RsaComms.DiallerConnectionStatusUpdate, AddressOf ConnectionStatusUpdate
+            RemoveHandler RsaComms.DataReceived, AddressOf RSADataReceived
+            RemoveHandler RsaComms.ConnectionDissconnected, AddressOf RsaDissconneced
+            RsaComms.Disconnect()
+        End If
         RsaComms = New RemoteServiceAppAPI.RemoteServiceConn
 
         AddHandler RsaComms.DiallerConnectionStatusUpdate, AddressOf ConnectionStatusUpdate
         AddHandler RsaComms.DataReceived, AddressOf RSADataReceived
         AddHandler RsaComms.ConnectionDissconnected, AddressOf RsaDissconneced
 
-        If RsaComms.Connect(Host, CShort(Port)) Then
+        If RsaComms.Connect(Host, Port) Then
             If RsaComms.AuthenticateBasic(UserName, Password) = RemoteServiceAppAPI.EnumAuthenticationResults.Pass Then
                 ' GroupNumber must be numeric and fit a Short, or CShort throws.
                 If RsaComms.StartUploadDownloadSession(AccountName, CShort(GroupNumber)) <> RemoteServiceAppAPI.StartUdlResponses.SUCCESS_WAITING_FOR_CONNECTION Then

@@ -10,6 +10,7 @@ Public Class ClsDriverComm
     Private DataCountRx As Integer = 0
     Private CurrentBaudRate As Integer = 0
     Private RxBuffer() As Byte
+    Private RxCount As Integer = 0
 
     Private DriverInQueue(256) As Byte
     Private DriverInQueueIdx As Integer = 0
@@ -64,26 +65,36 @@ Public Class ClsDriverComm
 
     Private Shared Sub PipeReadCallback(ByVal Result As IAsyncResult)
         Dim sender = DirectCast(Result.AsyncState, ClsDriverComm)
-        Dim bytesRead As Integer = sender.pipeClient.EndRead(Result)
+        Dim bytesRead As Integer = 0
+        ' Once Dispose has closed the pipe, the pending read ends in an exception, which is taken
+        ' as a zero-byte read.
+        Try
+            bytesRead = sender.pipeClient.EndRead(Result)
+        Catch ex As Exception
+        End Try
         Dim temp As Byte() = sender.RxBuffer
 
         If bytesRead <> 0 Then
-            ' A new buffer is posted before temp is processed, so the next read cannot overwrite
-            ' the packet being handled.
-            ReDim sender.RxBuffer(140)
-            sender.pipeClient.BeginRead(sender.RxBuffer, 0, sender.RxBuffer.Length, New AsyncCallback(AddressOf PipeReadCallback), sender)
+            ' Reads fill the buffer until it holds one whole frame. The frame is processed before
+            ' the next read is posted, so frames are handled one at a time and in order.
+            sender.RxCount += bytesRead
+            If sender.RxCount = temp.Length Then
+                sender.RxCount = 0
+                ' Exceptions from malformed packets are discarded so nothing propagates out of the
+                ' callback.
+                Try
+                    ProcessInData(temp, sender)
+                Catch ex As Exception
+                End Try
+                ReDim sender.RxBuffer(140)
+            End If
+            sender.pipeClient.BeginRead(sender.RxBuffer, sender.RxCount, sender.RxBuffer.Length - sender.RxCount, New AsyncCallback(AddressOf PipeReadCallback), sender)
         Else
             ' A zero-byte read means the server closed the pipe; no further read is posted after
             ' this.
             Console.WriteLine("Disconnected")
             sender.pipeClient.Close()
         End If
-        ' Exceptions from malformed packets are discarded so nothing propagates out of the
-        ' callback.
-        Try
-            ProcessInData(temp, sender)
-        Catch ex As Exception
-        End Try
     End Sub
 
     Private disposedValue As Boolean = False        ' To detect redundant calls
@@ -91,7 +102,7 @@ Public Class ClsDriverComm
     ' IDisposable
     Protected Overridable Sub Dispose(ByVal disposing As Boolean)
         If Not Me.disposedValue Then
-            
+            If disposing AndAlso pipeClient IsNot Nothing Then pipeClient.Close()
         End If
         Me.disposedValue = True
     End Sub
@@ -124,6 +135,7 @@ Public Class ClsDriverComm
         Select Case Type
             Case ClientPacketType.ClientPacketType_Data_IN
                 'raise event Data Received
+                sender.DataCountRx += len
                 sender.RaiseDataReceived(PortIdx, temp)
             Case ClientPacketType.ClientPacketType_State_IN
                 ' raise event Baud Rate Changed
@@ -186,6 +198,7 @@ Public Class ClsDriverComm
                 ' Every write sends the first 139 bytes of the 140-byte frame, whatever the
                 ' payload length.
                 pipeClient.Write(Output, 0, Output.Length - 1)
+                DataCountTx += Output(2)
             End If
         End While
 

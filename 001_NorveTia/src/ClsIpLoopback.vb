@@ -4,6 +4,8 @@ Imports System.Net
 
 Public Class ClsIpLoopback
     Public LoopBackSocket As Socket
+    ' The last accepted loopback connection, which SendData writes to.
+    Private Shared ClientSocket As Socket
 
     ''' <summary>
     ''' Listens on TCP port 10001 on all IPv4 interfaces; the accept callback keeps only connections
@@ -28,6 +30,7 @@ Public Class ClsIpLoopback
         Dim IpOctet() As String = myClient.LocalEndPoint.ToString.Split(":"c)(0).Split("."c)
 
         If IpOctet(0) = "127" Then
+            ClientSocket = myClient
             Dim account As String = CType(IpOctet(1), Integer).ToString("d2") & CType(IpOctet(2), Integer).ToString("d2") & CType(IpOctet(3), Integer).ToString("d2")
 
             'Search instance of Form1
@@ -70,12 +73,14 @@ Public Class ClsIpLoopback
             Dim tempData(read - 1) As Byte
             Array.ConstrainedCopy(state.buffer, 0, tempData, 0, read)
             s.BeginReceive(state.buffer, 0, state.BufferSize, 0, New AsyncCallback(AddressOf readCallback), state)
+        Else
+            s.Close()
         End If
     End Sub
 
     Public Sub SendData(ByVal data() As Byte)
-        If LoopBackSocket.Connected Then
-            LoopBackSocket.Send(data)
+        If ClientSocket IsNot Nothing AndAlso ClientSocket.Connected Then
+            ClientSocket.Send(data)
         End If
     End Sub
 End Class

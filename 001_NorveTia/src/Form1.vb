@@ -313,8 +313,7 @@ Public Class Form1
             AddHandler oPortInfo.RsaComms.AuthenticationResponse, AddressOf AuthenticationResult
             AddHandler oPortInfo.RsaComms.ConnectionDissconnected, AddressOf RSADisconnected
         End If
-        ' CShort throws for ports above 32767.
-        oPortInfo.RsaComms.BeginConnect(DiallerIp, CShort(CInt(DiallerPort))) 'Connects, then logs in once connected
+        oPortInfo.RsaComms.BeginConnect(DiallerIp, CInt(DiallerPort)) 'Connects, then logs in once connected
         ProgressBarLogin.Value = 2
     End Sub
 
@@ -761,7 +760,7 @@ Public Class Form1
 
 
             For Each connection As String In My.Settings.Connections
-                settings = connection.Split(","c)
+                settings = connection.Split({","c}, 4)
 
                 If settings(0) = ComboBoxARC.SelectedItem Then
                     Exit For
@@ -773,7 +772,7 @@ Public Class Form1
 
         If settings IsNot Nothing AndAlso settings.Length > 2 Then
             TextBoxUserName.Text = settings(2)
-            TextBoxPassword.Text = settings(3)
+            TextBoxPassword.Text = If(settings.Length > 3, settings(3), "")
         End If
     End Sub
 

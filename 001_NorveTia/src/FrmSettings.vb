@@ -6,9 +6,14 @@ Public Class FrmSettings
     Private Sub ButtonSaveSettings_Click(sender As Object, e As EventArgs) Handles ButtonSaveSettings.Click
 
         My.Settings.AutoLogin = Me.CheckBoxAutoLogin.Checked
-        ' Non-numeric text makes CInt throw here, before the connection and modem lists are
+        ' Text that is not a whole number is refused before the connection and modem lists are
         ' cleared.
-        My.Settings.ReRouteLength = CInt(Me.TextBoxForwardLength.Text)
+        Dim _forwardLength As Integer
+        If Not Integer.TryParse(Me.TextBoxForwardLength.Text, _forwardLength) Then
+            MsgBox("The Dial String Forward Length must be a whole number")
+            Exit Sub
+        End If
+        My.Settings.ReRouteLength = _forwardLength
         Dim connarray As New ArrayList
         'Connections
         My.Settings.Connections.Clear()
@@ -56,8 +61,9 @@ Public Class FrmSettings
                     _connectionPass = _connectionrow.Cells("ConnPsw").Tag.ToString
                 End If
 
-                ' Load splits on commas, so a comma inside any field shifts the fields after it.
-                ' Saved rows always have four fields, user and password possibly empty.
+                ' Load splits on the first three commas, so the password may hold commas but a comma
+                ' in an earlier field shifts the fields after it. Saved rows always have four
+                ' fields, user and password possibly empty.
                 My.Settings.Connections.Add(_connectionstring & "," & _connectionhost & "," & _connectionUser & "," & _connectionPass)
             End If
         Next
@@ -103,7 +109,7 @@ Public Class FrmSettings
             For Each _dbconnection As String In My.Settings.Connections
                 ' An entry with no comma makes _vals(1) throw. Example: "A,h,u,p" gives four
                 ' parts, while "A,h" gives two and leaves user and password empty.
-                Dim _vals() As String = _dbconnection.Split(",")
+                Dim _vals() As String = _dbconnection.Split({","c}, 4)
                 Dim _name As New String("")
                 Dim _host As New String("")
                 Dim _user As New String("")
@@ -112,6 +118,8 @@ Public Class FrmSettings
                 _host = _vals(1)
                 If _vals.Length > 2 Then
                     _user = _vals(2)
+                End If
+                If _vals.Length > 3 Then
                     _password = _vals(3)
                 End If
                 'Need to pass in a password string the size of the actual password so the user can see it is entered
@@ -201,41 +209,18 @@ Public Class FrmSettings
                     _gridCellString = ""
                 End If
 
-                ' Compares the plain length in Tag with the shown length to detect deletion or
-                ' typing at the end of the text.
-                If _passwordTextBoxPasswordString.Length > _sendertextbox.Text.Length Then
-                    'Backspace Deleting
-                    Me.DataGridView1.CurrentCell.Tag = _passwordTextBoxPasswordString.Remove(_passwordTextBoxPasswordString.Length - (_passwordTextBoxPasswordString.Length - _sendertextbox.Text.Length), (_passwordTextBoxPasswordString.Length - _sendertextbox.Text.Length))
-                    Me.DataGridView1.CurrentCell.Value = Me.DataGridView1.CurrentCell.Value.ToString.Remove(_gridCellString.Length - (_gridCellString.Length - _sendertextbox.Text.Length), (_gridCellString.Length - _sendertextbox.Text.Length))
-
-                    ' A selection was replaced by a typed character. Example: Tag "abcde" and text
-                    ' "**x" leave Tag "abx" and text "***".
-                    If _passwordTextBoxPasswordString.Length - _sendertextbox.Text.Length > 1 Then
-                        'Delete Highlight
-                        Me.DataGridView1.CurrentCell.Tag = Me.DataGridView1.CurrentCell.Tag.ToString.Remove(_sendertextbox.Text.Length - 1, 1)
-                        Me.DataGridView1.CurrentCell.Tag += Mid(_sendertextbox.Text, ((_passwordTextBoxPasswordString.Length + _sendertextbox.Text.Length) - _passwordTextBoxPasswordString.Length))
-                        _sendertextbox.Text = _sendertextbox.Text.Remove(_sendertextbox.Text.Length - 1, 1)
-                        _sendertextbox.Text += "*"
-                        _sendertextbox.SelectionStart = _sendertextbox.Text.Length
-                    End If
-                ElseIf _passwordTextBoxPasswordString.Length < _sendertextbox.Text.Length Then
-                    'Adding Chars
-                    If Me.DataGridView1.CurrentCell.Tag Is Nothing Then
-                        ' The start works out to the text length, so Mid takes the last character,
-                        ' which is the one just typed.
-                        Me.DataGridView1.CurrentCell.Tag = Mid(_sendertextbox.Text, ((_passwordTextBoxPasswordString.Length + _sendertextbox.Text.Length) - _passwordTextBoxPasswordString.Length))
-                    Else
-                        Me.DataGridView1.CurrentCell.Tag += Mid(_sendertextbox.Text, ((_passwordTextBoxPasswordString.Length + _sendertextbox.Text.Length) - _passwordTextBoxPasswordString.Length))
-                    End If
-                    ' Removes the typed character from the shown text so that it can be replaced
-                    ' by an asterisk.
-                    _sendertextbox.Text = _sendertextbox.Text.Remove(_gridCellString.Length, (_sendertextbox.Text.Length - _passwordTextBoxPasswordString.Length))
-                    _sendertextbox.Text += "*"
-                    _sendertextbox.SelectionStart = _sendertextbox.Text.Length
+                ' The shown text is asterisks apart from what was just typed or pasted, which ends at
+                ' the caret; the asterisks after the caret stand for the end of the plain text in
+                ' Tag. Example: Tag "abcde" with "*x**" and the caret at 2 gives Tag "axde" and
+                ' "****".
+                Dim _caret As Integer = _sendertextbox.SelectionStart
+                Dim _typed As Integer = _sendertextbox.Text.Replace("*", "").Length
+                If _typed > 0 OrElse _passwordTextBoxPasswordString.Length <> _sendertextbox.Text.Length Then
+                    Me.DataGridView1.CurrentCell.Tag = Strings.Left(_passwordTextBoxPasswordString, _caret - _typed) & Mid(_sendertextbox.Text, _caret - _typed + 1, _typed) & Strings.Right(_passwordTextBoxPasswordString, _sendertextbox.Text.Length - _caret)
+                    _sendertextbox.Text = New String("*"c, _sendertextbox.Text.Length)
+                    _sendertextbox.Select(_caret, 0)
                     ' Keeps the cell's asterisks the same length as the plain text in Tag.
-                    Me.DataGridView1.CurrentCell.Value += "*"
-
-
+                    Me.DataGridView1.CurrentCell.Value = _sendertextbox.Text
                 End If
 
                 Me.ProcessingPasswordTextChange = False

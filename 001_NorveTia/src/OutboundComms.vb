@@ -119,34 +119,39 @@ Public Class OutboundComms
         timer.Stop()
 
         'Init comms with each of our ports validating the state of the modem and performing the relevent action
-        Select Case OutboundModems(CurrentModemIdx).state
-            ' OutboundModems holds Object, so these member calls are late bound.
-            Case OutBoundModemState.Closed
-                'This Port is closed. Attempt to connect
-                OutboundModems(CurrentModemIdx).Connect()
-            Case OutBoundModemState.Uninitialized
-                OutboundModems(CurrentModemIdx).SendInitString()
-            Case OutBoundModemState.Idle
-                'Do nothing
-            Case OutBoundModemState.Dialling
-                'Do nothing
-            Case OutBoundModemState.Connected
-                'Do nothing
-            Case OutBoundModemState.Failed
-                'Connection failed for some reason. Lets try again.
-                OutboundModems(CurrentModemIdx).Connect()
-            ' ATH is repeated on every visit until the modem answers, which moves it to
-            ' Uninitialized.
-            Case OutBoundModemState.HangingUp
-                OutboundModems(CurrentModemIdx).SendATH()
-        End Select
+        ' The timer is started again and the next modem taken even when this one throws, for example
+        ' before any modem is added or when a port write fails.
+        Try
+            Select Case OutboundModems(CurrentModemIdx).state
+                ' OutboundModems holds Object, so these member calls are late bound.
+                Case OutBoundModemState.Closed
+                    'This Port is closed. Attempt to connect
+                    OutboundModems(CurrentModemIdx).Connect()
+                Case OutBoundModemState.Uninitialized
+                    OutboundModems(CurrentModemIdx).SendInitString()
+                Case OutBoundModemState.Idle
+                    'Do nothing
+                Case OutBoundModemState.Dialling
+                    'Do nothing
+                Case OutBoundModemState.Connected
+                    'Do nothing
+                Case OutBoundModemState.Failed
+                    'Connection failed for some reason. Lets try again.
+                    OutboundModems(CurrentModemIdx).Connect()
+                ' ATH is repeated on every visit until the modem answers, which moves it to
+                ' Uninitialized.
+                Case OutBoundModemState.HangingUp
+                    OutboundModems(CurrentModemIdx).SendATH()
+            End Select
+        Finally
 
-        'Start the timer again
-        timer.Start()
+            'Start the timer again
+            timer.Start()
 
-        'Increment the index of the current modem that we are going to test
-        CurrentModemIdx += 1
-        If CurrentModemIdx = OutboundModems.Count Then CurrentModemIdx = 0
+            'Increment the index of the current modem that we are going to test
+            CurrentModemIdx += 1
+            If CurrentModemIdx >= OutboundModems.Count Then CurrentModemIdx = 0
+        End Try
 
     End Sub
 

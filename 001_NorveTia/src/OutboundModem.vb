@@ -161,10 +161,11 @@ Public Class OutboundModem
                         Exit Sub
                     End If
                     'Check for failed connection messages
-                    If (IncommingResponse.Contains("NO CARRIER")) And (IncommingResponse.EndsWith(vbCr)) Then
-                        ' A verbose NO CARRIER while dialling skips the hang-up and goes straight
-                        ' back to re-initialisation. The numeric path below goes through
-                        ' HangingUp.
+                    If (IncommingResponse.Contains("NO CARRIER") Or IncommingResponse.Contains("BUSY") Or _
+                        IncommingResponse.Contains("NO DIALTONE") Or IncommingResponse.Contains("NO ANSWER")) And (IncommingResponse.EndsWith(vbCr)) Then
+                        ' A verbose NO CARRIER, BUSY, NO DIALTONE or NO ANSWER while dialling skips
+                        ' the hang-up and goes straight back to re-initialisation. The numeric path
+                        ' below goes through HangingUp.
                         state = OutBoundModemState.Uninitialized
                         IncommingResponse = ""
                         RaiseEvent Dissconnected(Me.ComPort.PortName)
@@ -181,11 +182,11 @@ Public Class OutboundModem
 
                         state = OutBoundModemState.Connected
                         IncommingResponse = ""
-                    End If
-                    'Check for failed connection messages
-                    If (IncommingResponse.Contains("3" & vbCr)) Or (IncommingResponse.Contains("0" & vbCr)) Then
-                        ' This check runs after the connect check, so if both match the modem ends
-                        ' in HangingUp.
+                        'Check for failed connection messages (NO CARRIER, BUSY, NO DIALTONE, NO ANSWER)
+                    ElseIf (IncommingResponse.Contains("3" & vbCr)) Or (IncommingResponse.Contains("0" & vbCr)) Or _
+                        (IncommingResponse.Contains("7" & vbCr)) Or (IncommingResponse.Contains("6" & vbCr)) Or (IncommingResponse.Contains("8" & vbCr)) Then
+                        ' Checked only when no connect code matched, so "10" CR (CONNECT 2400) is a
+                        ' connect and not a "0" CR.
                         state = OutBoundModemState.HangingUp
                         IncommingResponse = ""
                         RaiseEvent Dissconnected(Me.ComPort.PortName)
@@ -206,8 +207,9 @@ Public Class OutboundModem
 
                 Else
 
-                    'Check for failed connection messages
-                    If (IncommingResponse.Contains("3" & vbCr)) Or (IncommingResponse.Contains("0" & vbCr)) Then
+                    'Check for failed connection messages, sent by the modem on their own; the
+                    ' call's data may hold the same characters.
+                    If (svalue = "3" & vbCr) Or (svalue = "0" & vbCr) Then
                         state = OutBoundModemState.HangingUp
                         IncommingResponse = ""
                         RaiseEvent Dissconnected(Me.ComPort.PortName)

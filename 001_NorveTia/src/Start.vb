@@ -73,13 +73,12 @@ Public Module Start
                         Dim portFound As Boolean = False
                         Dim PortsInComputer As New Microsoft.VisualBasic.Devices.Ports
                         For Each AvailablePort As String In PortsInComputer.SerialPortNames
-                            If AvailablePort.Contains(ComNum) Then
+                            If AvailablePort.EndsWith(ComNum) Then
                                 portFound = True
                                 Exit For
                             End If
                         Next
                         If portFound Then
-                            PortCount += 1
                             ' The last "&" segment of the DeviceID becomes PortIdx, the key that
                             ' routes driver events to this AT; a DeviceID ending "&2" gives 2. A
                             ' non-numeric value or one outside 0-255 throws, and the device is
@@ -97,6 +96,7 @@ Public Module Start
                             AddHandler TmpAT.DirectIpDial, AddressOf AtDirectIpDialEvent
                             AddHandler TmpAT.Dissconnect, AddressOf AtDissconnect
                             ActiveRsaPorts.Add(TmpAT)
+                            PortCount += 1
                         Else
                             ' Unmatched COM names are collected only for the warning written when
                             ' no port is usable.
@@ -135,6 +135,8 @@ Public Module Start
                 Catch ex As Exception
                     'ignore
                 End Try
+                Notify1.Visible = False
+                Notify1.Dispose()
                 Exit Function
             End If
 
@@ -396,7 +398,7 @@ Public Module Start
 
     ''' <summary>
     ''' Multi-port mode uses only the first Connections entry, passing its fields 2, 3 and 1. The
-    ''' entry needs at least four comma-separated fields.
+    ''' entry needs at least four comma-separated fields; the fourth, the password, may hold commas.
     ''' </summary>
     Private Sub AtRsaDialEvent(ByVal PortIdx As Byte, ByVal AccountName As String, ByVal GroupNumber As Integer)
         If CurrentMode = ApplicationModes.MODE_Mulit_Port Then 'mode_multi
@@ -404,7 +406,7 @@ Public Module Start
             If AtRef IsNot Nothing Then
                 If My.Settings.Connections IsNot Nothing Then
                     If My.Settings.Connections.Count > 0 Then
-                        Dim SettingsText() As String = My.Settings.Connections(0).split(",")
+                        Dim SettingsText() As String = My.Settings.Connections(0).split({","c}, 4)
                         AtRef.AtRsaDial(AccountName, CStr(GroupNumber), SettingsText(2), SettingsText(3), SettingsText(1), 10001)
                     End If
                 End If

@@ -53,6 +53,28 @@ Public Class DriverCommTests
                 received.AddRange(f.Skip(4).Take(expectedLength))
             Next
             Assert.Equal(data, received.ToArray())
+
+            ' A frame that arrives in two reads is one frame; frames written together come in order.
+            Dim split As Byte() = Frame(2, ClientPacketType.ClientPacketType_Data_IN, Text.Encoding.ASCII.GetBytes("ATZ"))
+            server.Write(split, 0, 2)
+            server.Flush()
+            Threading.Thread.Sleep(200)
+            Dim burst As New List(Of Byte)(split.Skip(2))
+            For i As Integer = 0 To 19
+                burst.AddRange(Frame(2, ClientPacketType.ClientPacketType_Data_IN, Text.Encoding.ASCII.GetBytes(i.ToString())))
+            Next
+            server.Write(burst.ToArray(), 0, burst.Count)
+            server.Flush()
+            For Each expected As String In {"ATZ"}.Concat(Enumerable.Range(0, 20).Select(Function(i) i.ToString()))
+                Assert.True(events.TryTake(ev, 5000))
+                Assert.Equal("data 2 " & expected, ev)
+            Next
+
+            ' Disposing the driver connection closes the pipe.
+            comm.Dispose()
+            Dim closing As Threading.Tasks.Task(Of Integer) = server.ReadAsync(New Byte(0) {}, 0, 1)
+            Assert.True(closing.Wait(5000))
+            Assert.Equal(0, closing.Result)
         End Using
     End Sub
 End Class

@@ -24,11 +24,9 @@ Public Class ModemTests
     ''' <summary>
     ''' Modems as Start.Main sets them up in multi-port mode, with Start's own handlers.
     ''' </summary>
-    Private Shared Function Modems(ParamArray paths As String()) As OutboundComms
+    Private Shared Function Modems(path As String, Optional baud As Integer = 9600, Optional init As String = "E0V1") As OutboundComms
         Dim comms As New OutboundComms
-        For Each path As String In paths
-            comms.NewModem(path, 9600, "E0V1")
-        Next
+        comms.NewModem(path, baud, init)
         comms.GetType().GetEvent("ForwardDataToRsaPort").AddEventHandler(comms, PortUnderTest.StartHandler(GetType(OutboundComms.ForwardDataToRsaPortEventHandler), "ForwardDataToRsaPort"))
         comms.GetType().GetEvent("ForwardDissonnectToRsaPort").AddEventHandler(comms, PortUnderTest.StartHandler(GetType(OutboundComms.ForwardDissonnectToRsaPortEventHandler), "ForwardDissconnectToRsaPort"))
         comms.Start()
@@ -80,6 +78,42 @@ Public Class ModemTests
             Assert.True(WaitForState(comms, OutBoundModemState.Idle))
         End Using
         farEnd.Stop()
+    End Sub
+
+    ''' <summary>
+    ''' With V0 the results are numbers: CONNECT 2400 is "10" CR, and the same text in the call's
+    ''' data is data.
+    ''' </summary>
+    <Fact>
+    Public Sub NumericResultsKeepTheCallUp()
+        Dim comms As OutboundComms = Modems(ModemAt(), 2400, "E0V0")
+        Assert.True(WaitForState(comms, OutBoundModemState.Idle))
+        Dim farEnd As New TcpListener(IPAddress.Loopback, FarEndPort)
+        farEnd.Start()
+        Using pipe As New DriverPipe
+            Dim p As New PortUnderTest
+            Start.ActiveRsaPorts = New ArrayList From {p.Port}
+            p.Type("ATD01234567890" & vbCr)
+            Using line As TcpClient = farEnd.AcceptTcpClient()
+                Assert.Equal("10" & vbCr, pipe.Text("10" & vbCr))
+                line.GetStream().Write(Text.Encoding.ASCII.GetBytes("10" & vbCr), 0, 3)
+                Assert.Equal("10" & vbCr, pipe.Text("10" & vbCr))
+                Threading.Thread.Sleep(200)
+                Assert.Equal(OutBoundModemState.Connected, State(comms, 0))
+                Assert.Equal(AT.AT_STATE.DATA, p.Port.AtState)
+            End Using
+        End Using
+        farEnd.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub ModemAddedAfterTheUpkeepStartedIsMadeReady()
+        Dim comms As New OutboundComms
+        comms.Start()
+        ' The first visits find no modem.
+        Threading.Thread.Sleep(2500)
+        comms.NewModem(ModemAt(), 9600, "E0V1")
+        Assert.True(WaitForState(comms, OutBoundModemState.Idle))
     End Sub
 
     <Fact>

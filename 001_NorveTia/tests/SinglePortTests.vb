@@ -6,8 +6,9 @@ Imports System.Reflection
 ''' licence gate in front of it.
 ''' </summary>
 Public Class SinglePortTests
-    Private Const ClientPort As Integer = 21023
-    Private Const DiallerPort As Integer = 21024
+    ' A client port above 32767, as a centre may have.
+    Private Const ClientPort As Integer = 41023
+    Private Const DiallerPort As Integer = 41024
     Private Shared ReadOnly Server As New Lazy(Of RemoteServiceServer.Server)(
         Function()
             Dim srv As New RemoteServiceServer.Server({"user,engineer,secret", "user,twofactor,secret,123456",

@@ -13,12 +13,22 @@ Public Class WindowTests
         form.CheckBoxAutoLogin.Checked = True
         form.TextBoxForwardLength.Text = "7"
         Dim row As Integer = form.DataGridView1.Rows.Add("Centre", "127.0.0.1:10005", "engineer", "******")
-        form.DataGridView1.Rows(row).Cells("ConnPsw").Tag = "secret"
+        form.DataGridView1.Rows(row).Cells("ConnPsw").Tag = "sexxxt"
+        ' A selection deleted, then text with a comma pasted, in the middle of the password.
+        form.DataGridView1.CurrentCell = form.DataGridView1.Rows(row).Cells("ConnPsw")
+        form.DataGridView1.BeginEdit(True)
+        Dim box As TextBox = CType(form.DataGridView1.EditingControl, TextBox)
+        box.Select(2, 3)
+        box.SelectedText = ""
+        box.SelectedText = "c,re"
+        Assert.Equal("*******", box.Text)
+        form.DataGridView1.EndEdit()
+        Assert.Equal("sec,ret", form.DataGridView1.Rows(row).Cells("ConnPsw").Tag)
         form.DataGridViewModems.Rows.Add("/dev/ttyMODEM0", "9600", "E0V1")
         form.ButtonSaveSettings.PerformClick()
         Assert.True(form.IsDisposed)
 
-        Assert.Equal({"Centre,127.0.0.1:10005,engineer,secret"}, Global.NorveTia.My.Settings.Connections.Cast(Of String)())
+        Assert.Equal({"Centre,127.0.0.1:10005,engineer,sec,ret"}, Global.NorveTia.My.Settings.Connections.Cast(Of String)())
         Assert.Equal({"/dev/ttyMODEM0,9600,E0V1"}, Global.NorveTia.My.Settings.Modems.Cast(Of String)())
         Global.NorveTia.My.Settings.Reload()
         Dim again As New FrmSettings
@@ -26,8 +36,8 @@ Public Class WindowTests
         Assert.True(again.CheckBoxAutoLogin.Checked)
         Assert.Equal("7", again.TextBoxForwardLength.Text)
         Dim cells As DataGridViewCellCollection = again.DataGridView1.Rows(0).Cells
-        Assert.Equal({"Centre", "127.0.0.1:10005", "engineer", "******"}, {cells(0).Value, cells(1).Value, cells(2).Value, cells(3).Value})
-        Assert.Equal("secret", cells(3).Tag)
+        Assert.Equal({"Centre", "127.0.0.1:10005", "engineer", "*******"}, {cells(0).Value, cells(1).Value, cells(2).Value, cells(3).Value})
+        Assert.Equal("sec,ret", cells(3).Tag)
         Assert.Equal({"/dev/ttyMODEM0", "9600", "E0V1"}, again.DataGridViewModems.Rows(0).Cells.Cast(Of DataGridViewCell)().Select(Function(c) c.Value))
         again.Close()
     End Sub
@@ -38,8 +48,13 @@ Public Class WindowTests
         Dim form As New FrmSettings
         form.Show()
         Assert.False(form.DataGridViewModems.Visible)
-        form.DataGridView1.Rows.Add(Nothing, "127.0.0.1", "engineer", "")
+        form.TextBoxForwardLength.Text = ""
         Dim messages As List(Of String) = Dialogs.Answering(Sub() form.ButtonSaveSettings.PerformClick())
+        Assert.Single(messages)
+        Assert.Contains("must be a whole number", messages(0))
+        form.TextBoxForwardLength.Text = "10"
+        form.DataGridView1.Rows.Add(Nothing, "127.0.0.1", "engineer", "")
+        messages = Dialogs.Answering(Sub() form.ButtonSaveSettings.PerformClick())
         Assert.Single(messages)
         Assert.Contains("does not have a name", messages(0))
         Assert.False(form.IsDisposed)

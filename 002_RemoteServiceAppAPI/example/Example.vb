@@ -9,7 +9,7 @@ Module Example
             Console.WriteLine("Usage: RemoteServiceExample.exe <host> <port> <user> <password> <account>")
             Return
         End If
-        If Not Conn.Connect(args(0), CShort(args(1))) Then
+        If Not Conn.Connect(args(0), CInt(args(1))) Then
             Console.WriteLine("Connect failed: " & Conn.LastError.ToString())
             Return
         End If

@@ -66,7 +66,7 @@ Public Class RemoteServiceConn
     '   Returns:
     '       If successful returns TRUE otherwise FALSE
     '
-    Public Function Connect(HostName As String, Optional port As Int16 = 10001) As Boolean
+    Public Function Connect(HostName As String, Optional port As Integer = 10001) As Boolean
         Dim IP As Net.IPAddress = Nothing
         If Not Net.IPAddress.TryParse(HostName, IP) Then
             IP = System.Net.Dns.GetHostEntry(HostName).AddressList(0)
@@ -75,7 +75,7 @@ Public Class RemoteServiceConn
         Return DoConnect(IP, port)
     End Function
 
-    Public Function Connect(IP As System.Net.IPAddress, Optional port As Int16 = 10001) As Boolean
+    Public Function Connect(IP As System.Net.IPAddress, Optional port As Integer = 10001) As Boolean
         Return DoConnect(IP, port)
     End Function
     '   RemoteServiceAppAPI.BeginConnect
@@ -95,7 +95,7 @@ Public Class RemoteServiceConn
     '       An object containing the handle to the current connection.
     '   Returns:
     '       No result.  However call the ConnectionResponse with the result as a parameter 
-    Public Sub BeginConnect(HostName As String, Optional port As Int16 = 10001)
+    Public Sub BeginConnect(HostName As String, Optional port As Integer = 10001)
         Dim IP As Net.IPAddress = Nothing
         If Not Net.IPAddress.TryParse(HostName, IP) Then
             IP = System.Net.Dns.GetHostEntry(HostName).AddressList(0)
@@ -114,7 +114,7 @@ Public Class RemoteServiceConn
 
     End Sub
 
-    Public Sub BeginConnect(IP As System.Net.IPAddress, Optional port As Int16 = 10001)
+    Public Sub BeginConnect(IP As System.Net.IPAddress, Optional port As Integer = 10001)
 
         MyLastError = LastError.NONE
         LinkEncrypted = False
@@ -387,7 +387,7 @@ Public Class RemoteServiceConn
 
     End Sub
 
-    Private Function DoConnect(IP As System.Net.IPAddress, Port As Int16) As Boolean
+    Private Function DoConnect(IP As System.Net.IPAddress, Port As Integer) As Boolean
         LinkEncrypted = False
 
         MyLastError = LastError.NONE

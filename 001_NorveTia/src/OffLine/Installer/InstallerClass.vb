@@ -15,12 +15,13 @@ Namespace OffLine.Installer
     Private CONNECTION_STRING As String = ""
 
     ''' <summary>
-    ''' Ansi entry point, so the string arguments are marshalled as ANSI.
+    ''' Ansi entry point, so the string arguments are marshalled as ANSI. The DWORD arguments are
+    ''' 32-bit Integers.
     ''' </summary>
     Declare Function SetupCopyOEMInf Lib "setupapi" Alias "SetupCopyOEMInfA" ( _
          ByVal SourceInfFileName As String, ByVal OEMSourceMediaLocation As String, _
-         ByVal OEMSourceMediaType As Long, ByVal CopyStyle As Long, ByVal DestinationInfFileName As String, _
-        ByVal DestinationInfFileNameSize As Long, ByRef RequiredSize As Long, ByVal DestinationInfFileNameComponent As String) As Boolean
+         ByVal OEMSourceMediaType As Integer, ByVal CopyStyle As Integer, ByVal DestinationInfFileName As String, _
+        ByVal DestinationInfFileNameSize As Integer, ByRef RequiredSize As Integer, ByVal DestinationInfFileNameComponent As String) As Boolean
 
     Private Sub MyInstaller_Committing(ByVal sender As Object, ByVal e As System.Configuration.Install.InstallEventArgs) Handles Me.Committing
     End Sub
@@ -41,7 +42,7 @@ Namespace OffLine.Installer
         ' installed.
         For Each m In queryCollection
             'Check for InStr because Left(name,4)="Brarozo" may catch other Brarozo devices
-            If InStr(m("Name").ToString, "BRAROZO Remote Service Port") > 0 Then
+            If InStr(CStr(m("Name")), "BRAROZO Remote Service Port") > 0 Then
                 BrarozoBusPresent = True
             End If
         Next
@@ -88,8 +89,10 @@ Namespace OffLine.Installer
                     ' these files are taken from the install folder.
                     fromthis = Directory.GetParent(Context.Parameters("assemblypath")).ToString & "\RenbeliaVCPBrarozoBus V1.0.0.1.inf"
                     ' Copies the .inf into the system INF directory so Plug and Play can match the
-                    ' device later.
-                    SetupCopyOEMInf(fromthis, "", 0, 0, "", 64, 128, "")
+                    ' device later. The name it was copied to is not asked for (no buffer, size 0).
+                    If Not SetupCopyOEMInf(fromthis, "", 0, 0, Nothing, 0, 0, Nothing) Then
+                        MsgBox("The driver information file could not be copied (error " & Runtime.InteropServices.Marshal.GetLastWin32Error() & ")")
+                    End If
 
                     ' Example: install objchk_wxp_x86\i386\BRAROZO_Bus.inf "root\BRAROZOBus", with the
                     ' hardware ID quoted as one argument.
@@ -105,6 +108,7 @@ Namespace OffLine.Installer
                     ' Blocks until the driver tool exits, so the app below starts only after the
                     ' install attempt finishes.
                     p.WaitForExit()
+                    p.Dispose()
 
                 End If
             End If
