@@ -142,7 +142,7 @@ namespace RSAPortConfig
                     valuePtr = Marshal.AllocHGlobal(valueLength);
                     result = NativeMethods.RegQueryValueEx(keyHandle, deviceParamName, IntPtr.Zero, out pRegValueType, valuePtr, ref valueLength);
                 }
-                CheckWin32Error("RegQueryValueEx");
+                CheckWin32Error("RegQueryValueEx", result);
                 switch (pRegValueType)
                 {
                     case RegistryValueKind.DWord: val = (uint)Marshal.ReadInt32(valuePtr); break;
@@ -191,8 +191,7 @@ namespace RSAPortConfig
                 }
                 keyHandle = NativeMethods.SetupDiOpenDevRegKey(_hDevInfoSet, ref _DevInfoData, NativeMethods.DICS_FLAG.GLOBAL, 0, NativeMethods.DIREG.DEV, (uint)(RegSAM.WriteKey | RegSAM.CreateSubKey | RegSAM.SetValue));
                 CheckWin32Error("SetupDiOpenDevRegKey");
-                NativeMethods.RegSetValueEx(keyHandle, deviceParamName, 0, pRegValueType, valuePtr, valueLength);
-                CheckWin32Error("RegSetValueEx");
+                CheckWin32Error("RegSetValueEx", NativeMethods.RegSetValueEx(keyHandle, deviceParamName, 0, pRegValueType, valuePtr, valueLength));
             }
             finally
             {
@@ -219,7 +218,11 @@ namespace RSAPortConfig
                     if ((status & 1024u) != 0)
                         Thread.Sleep(100);
                     if ((problem & 1u) != 0)
+                    {
+                        result = NativeMethods.CM_Get_Sibling(ref childDevInst, childDevInst, 0);
+                        CheckWin32Error("CM_Get_Sibling");
                         continue;
+                    }
                     _aChildDevices.Add(new Device(childDevInst, index++));
                     result = NativeMethods.CM_Get_Sibling(ref childDevInst, _aChildDevices[_aChildDevices.Count - 1]._DevInfoData.devInst, 0);
                     CheckWin32Error("CM_Get_Sibling");
@@ -268,9 +271,13 @@ namespace RSAPortConfig
             EnumerateChildDevices();
         }
 
-        void CheckWin32Error(string message)
+        /// <summary>
+        /// Checks the thread's last error, or the given error code for the registry functions,
+        /// which return it instead.
+        /// </summary>
+        void CheckWin32Error(string message, int? errorCode = null)
         {
-            int result = Marshal.GetLastWin32Error();
+            int result = errorCode ?? Marshal.GetLastWin32Error();
             string prompt = new Win32Exception(result).Message;
             if (result == NativeMethods.ERROR_ACCESS_DENIED)
                 throw new ApplicationException("Access denied!");

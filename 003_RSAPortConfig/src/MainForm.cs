@@ -58,6 +58,9 @@ namespace RSAPortConfig
             {
                 int devNum = _BrarozoRsaBus.GetNumberOfDevices();
 
+                // A bus without ports shows 0, which is below the designer's Minimum of 1.
+                if (devNum < this.numRsaPorts.Minimum)
+                    this.numRsaPorts.Minimum = devNum;
                 this.numRsaPorts.Value = devNum;
                 this.listPortNames.Items.Clear();
 
@@ -72,7 +75,8 @@ namespace RSAPortConfig
                         this.listPortNames.Items.Add(new ListPortNameItem((int)dev.Index, dev.FriendlyName));
                     }
 
-                    Device selectedDev = _BrarozoRsaBus.ChildDevices[0];
+                    // The list is sorted, so the device shown at position 0 is read through its item.
+                    Device selectedDev = _BrarozoRsaBus.ChildDevices[(ListPortNameItem)this.listPortNames.Items[0]];
                     // The fallback values 1, 25, 240 and 30 match the designer defaults. They must
                     // stay equal to those in listPortNames_SelectedIndexChanged and
                     // IsPortConfigurationChanged, or an untouched port would be reported as
@@ -108,9 +112,10 @@ namespace RSAPortConfig
             // The implicit conversion turns the selected item into its device index, which is what
             // ChildDevices is indexed by. The combo position cannot be used here because the list
             // is sorted.
-            int selectedPortIndex = (ListPortNameItem)listPortNames.SelectedItem;
+            // A bus without ports has no port selected, and only the number of ports is applied.
+            int selectedPortIndex = listPortNames.SelectedItem != null ? (ListPortNameItem)listPortNames.SelectedItem : -1;
 
-            if (IsPortConfigurationChanged(selectedPortIndex))
+            if (selectedPortIndex >= 0 && IsPortConfigurationChanged(selectedPortIndex))
             {
                 try
                 {

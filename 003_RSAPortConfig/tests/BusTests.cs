@@ -91,6 +91,17 @@ namespace RSAPortConfig.Tests
         }
 
         [Fact]
+        public void WindowStartsOnABusWithoutPorts()
+        {
+            SetPortCount(0);
+            using (var form = new MainForm())
+            {
+                var ports = (System.Windows.Forms.NumericUpDown)typeof(MainForm).GetField("numRsaPorts", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(form);
+                Assert.Equal(0m, ports.Value);
+            }
+        }
+
+        [Fact]
         public void NoBusDeviceFailsToOpen()
         {
             Directory.Delete(BusDir, true);
