@@ -70,8 +70,8 @@ Public Class ModemTests
                 Assert.Equal("to port", pipe.Text("to port"))
             End Using
             Assert.Contains("NO CARRIER", pipe.Text("NO CARRIER" & vbCrLf))
-            Assert.Equal(AT.AT_STATE.IDLE, p.Port.AtState)
-            Assert.Equal(-1, p.Port.OutboundModemIdx)
+            ' The modem's text reaches the port just before its hang-up is handled.
+            Assert.True(Dialogs.WaitFor(Function() p.Port.AtState = AT.AT_STATE.IDLE AndAlso p.Port.OutboundModemIdx = -1))
             p.Type("AT" & vbCr)
             Assert.Equal(vbCrLf & "OK" & vbCrLf, p.Reply("OK" & vbCrLf))
             ' The modem is hung up and made ready again for the next call.
