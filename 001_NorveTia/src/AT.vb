@@ -473,7 +473,7 @@ Public Class AT
                 RemoveFromCommandBuff(1)
             ElseIf CommandBuffer.Length >= 2 Then
                 If CommandBuffer.Chars(0) = "&" And CommandBuffer.Chars(1) = "A" Then		' &A Require departure from normal ant default speed Check CCITT/Bell system, carrier detect control, ect.
-                    RemoveFromCommandBuff(1)
+                    RemoveFromCommandBuff(2)
                     ReadDecimal()
                     AtJustSendOK()
                 ElseIf CommandBuffer.Chars(0) = "&" And CommandBuffer.Chars(1) = "B" Then		' &B Failing Carrier Option

@@ -35,10 +35,24 @@ Namespace System.Management
 
     Public Class ManagementObjectCollection
         Inherits List(Of ManagementObject)
+        Implements IDisposable
+
+        ''' <summary>
+        ''' Nothing is held open here.
+        ''' </summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
     End Class
 
     Public Class ManagementObjectSearcher
+        Implements IDisposable
         Private ReadOnly ClassName As String
+
+        ''' <summary>
+        ''' Nothing is held open here.
+        ''' </summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
 
         ''' <summary>
         ''' Takes "Select * from &lt;class&gt;".

@@ -46,6 +46,8 @@ Namespace OffLine.Installer
                 BrarozoBusPresent = True
             End If
         Next
+        queryCollection.Dispose()
+        query.Dispose()
 
         If BrarozoBusPresent = False Then
             Dim OSinfo As OperatingSystem = Environment.OSVersion
