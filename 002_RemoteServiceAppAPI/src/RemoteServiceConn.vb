@@ -221,7 +221,7 @@ Public Class RemoteServiceConn
 
                 Case 17 ' database now open for exclusive access - wait for the dialler to connect
                     Result = StartUdlResponses.SUCCESS_WAITING_FOR_CONNECTION
-                    ProxySocket.BeginReceive(buffer, 0, BufferSize, 0, AddressOf ReceiveCallback, Me)
+                    ProxySocket.BeginReceive(buffer, 0, BufferSize, 0, AddressOf ReceiveCallback, ProxySocket)
 
                 Case 25
                     Disconnect()
@@ -327,7 +327,7 @@ Public Class RemoteServiceConn
             '   Now wait for reply from server to enable encryption
             Me_obj.ReceiveInformation()
             If Me_obj.LinkEncrypted Then
-                Me_obj.ProxySocket.BeginReceive(Me_obj.buffer, 0, BufferSize, 0, AddressOf Me_obj.ReceiveCallback, Me_obj)
+                Me_obj.ProxySocket.BeginReceive(Me_obj.buffer, 0, BufferSize, 0, AddressOf Me_obj.ReceiveCallback, Me_obj.ProxySocket)
                 Me_obj.ConnectionSuccessful()
             Else
                 Me_obj.Disconnect()
@@ -355,8 +355,10 @@ Public Class RemoteServiceConn
     Private Sub ReceiveCallback(ar As IAsyncResult)
         ' retrieve the state object and the handler socket
         'from the asynchronous state object.
-        Dim Me_obj As RemoteServiceConn = CType(ar.AsyncState, RemoteServiceConn)
-        Dim handler As Net.Sockets.Socket = Me_obj.ProxySocket
+        ' The state is the socket the receive was begun on: after a reconnect ProxySocket is
+        ' another socket, which the old receive's completion must not touch.
+        Dim Me_obj As RemoteServiceConn = Me
+        Dim handler As Net.Sockets.Socket = CType(ar.AsyncState, Net.Sockets.Socket)
         Dim ReadCount As Integer = 0
         Try
             ' get the bytes read from the client
@@ -381,7 +383,7 @@ Public Class RemoteServiceConn
         Finally
             ' start a new asynchronous read for the next block
             If handler.Connected AndAlso ReadCount Then
-                handler.BeginReceive(Me_obj.buffer, 0, BufferSize, 0, AddressOf ReceiveCallback, Me_obj)
+                handler.BeginReceive(Me_obj.buffer, 0, BufferSize, 0, AddressOf ReceiveCallback, handler)
             End If
         End Try
 
