@@ -67,7 +67,7 @@ Public Class ClsDriverComm
         Dim sender = DirectCast(Result.AsyncState, ClsDriverComm)
         Dim bytesRead As Integer = 0
         ' Once Dispose has closed the pipe, the pending read ends in an exception, which is taken
-        ' as a zero-byte read.
+        ' as a zero-byte read, and no next read can be posted.
         Try
             bytesRead = sender.pipeClient.EndRead(Result)
         Catch ex As Exception
@@ -88,7 +88,10 @@ Public Class ClsDriverComm
                 End Try
                 ReDim sender.RxBuffer(140)
             End If
-            sender.pipeClient.BeginRead(sender.RxBuffer, sender.RxCount, sender.RxBuffer.Length - sender.RxCount, New AsyncCallback(AddressOf PipeReadCallback), sender)
+            Try
+                sender.pipeClient.BeginRead(sender.RxBuffer, sender.RxCount, sender.RxBuffer.Length - sender.RxCount, New AsyncCallback(AddressOf PipeReadCallback), sender)
+            Catch ex As ObjectDisposedException
+            End Try
         Else
             ' A zero-byte read means the server closed the pipe; no further read is posted after
             ' this.
