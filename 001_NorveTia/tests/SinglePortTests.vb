@@ -84,6 +84,7 @@ Public Class SinglePortTests
         form.TextBoxAuthenticatorCode.Text = "123456"
         form.ButtonLogin2.PerformClick()
         Assert.True(Dialogs.WaitFor(Function() form.GuiStep = EnumGuiSteps.Search))
+        form.Dissconnect()
         form.CloseingApplication = True
         form.Close()
     End Sub
