@@ -94,7 +94,8 @@ Public Class RelayDialTests
             Assert.Equal(AT.AT_STATE.DATA, p.Port.AtState)
             Assert.Equal("", ReadText(dialler))
         End Using
-        Assert.Equal(AT.AT_STATE.IDLE, p.Port.AtState)
+        ' The server sees the link close while the port is still being returned to command mode.
+        Assert.True(Dialogs.WaitFor(Function() p.Port.AtState = AT.AT_STATE.IDLE))
     End Sub
 
     <Fact>
