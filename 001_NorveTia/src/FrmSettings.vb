@@ -201,12 +201,8 @@ Public Class FrmSettings
                 'Make sure this method is only called once every text change
                 Me.ProcessingPasswordTextChange = True
                 Dim _passwordTextBoxPasswordString As String = CType(Me.DataGridView1.CurrentCell.Tag, String)
-                Dim _gridCellString As String = CType(Me.DataGridView1.CurrentCell.Value, String)
                 If _passwordTextBoxPasswordString Is Nothing Then
                     _passwordTextBoxPasswordString = ""
-                End If
-                If _gridCellString Is Nothing Then
-                    _gridCellString = ""
                 End If
 
                 ' The shown text is asterisks apart from what was just typed or pasted, which ends at
