@@ -211,7 +211,7 @@ Public Class RemoteServiceConn
             Stay = False
             ReceiveInformation()
             Select Case LastResponse
-                Case 16 ' dialler is running....poll database 
+                Case EnumInformationElementTypes.PollState ' dialler is running....poll database 
                     If PollOK = True Then
                         Stay = True
                     Else
@@ -219,14 +219,14 @@ Public Class RemoteServiceConn
                         Result = StartUdlResponses.ERROR_DIALLER_NOT_POLLING
                     End If
 
-                Case 17 ' database now open for exclusive access - wait for the dialler to connect
+                Case EnumInformationElementTypes.LastPoll ' database now open for exclusive access - wait for the dialler to connect
                     Result = StartUdlResponses.SUCCESS_WAITING_FOR_CONNECTION
                     ProxySocket.BeginReceive(buffer, 0, BufferSize, 0, AddressOf ReceiveCallback, ProxySocket)
 
-                Case 25
+                Case EnumInformationElementTypes.AccessDenied
                     Disconnect()
                     Result = StartUdlResponses.ERROR_ACCESS_DENIED
-                Case 15
+                Case EnumInformationElementTypes.AccountInUse
                     Disconnect()
                     Result = StartUdlResponses.ERROR_DIALLER_IN_USE
                 Case Else
@@ -591,11 +591,11 @@ Public Class RemoteServiceConn
 
                     Case EnumInformationElementTypes.AuthenticationResult
                         Select Case ie.Payload(0)
-                            Case 0 ' passed
+                            Case EnumAuthenticationResults.Pass
                                 AuthenticatedState = EnumAuthenticationResults.Pass
-                            Case 2 'pass once - No more processing - authentication code required.
+                            Case EnumAuthenticationResults.AuthCodeRequired 'pass once - No more processing - authentication code required.
                                 AuthenticatedState = EnumAuthenticationResults.AuthCodeRequired
-                            Case 1
+                            Case EnumAuthenticationResults.Fail
                                 Disconnect()
                                 LinkEncrypted = False
                                 AuthenticatedState = EnumAuthenticationResults.Fail
