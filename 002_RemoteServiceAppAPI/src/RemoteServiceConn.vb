@@ -357,7 +357,6 @@ Public Class RemoteServiceConn
         'from the asynchronous state object.
         ' The state is the socket the receive was begun on: after a reconnect ProxySocket is
         ' another socket, which the old receive's completion must not touch.
-        Dim Me_obj As RemoteServiceConn = Me
         Dim handler As Net.Sockets.Socket = CType(ar.AsyncState, Net.Sockets.Socket)
         Dim ReadCount As Integer = 0
         Try
@@ -367,14 +366,14 @@ Public Class RemoteServiceConn
                 ReadCount = handler.EndReceive(ar)
                 If ReadCount > 0 Then
                     Dim Data(ReadCount - 1) As Byte
-                    Array.ConstrainedCopy(Me_obj.buffer, 0, Data, 0, ReadCount)
-                    Me_obj.DecodeData(Data)
-                    Me_obj.RaiseSearchResponse() 'hack
+                    Array.ConstrainedCopy(buffer, 0, Data, 0, ReadCount)
+                    DecodeData(Data)
+                    RaiseSearchResponse() 'hack
                 Else
                     handler.Shutdown(Net.Sockets.SocketShutdown.Both)
                     handler.Disconnect(False)
                     handler.Close()
-                    Me_obj.RaiseDissconnect()
+                    RaiseDissconnect()
                 End If
             End If
 
@@ -383,7 +382,7 @@ Public Class RemoteServiceConn
         Finally
             ' start a new asynchronous read for the next block
             If handler.Connected AndAlso ReadCount Then
-                handler.BeginReceive(Me_obj.buffer, 0, BufferSize, 0, AddressOf ReceiveCallback, handler)
+                handler.BeginReceive(buffer, 0, BufferSize, 0, AddressOf ReceiveCallback, handler)
             End If
         End Try
 
@@ -448,13 +447,11 @@ Public Class RemoteServiceConn
         ' Encode username and password
 
 
-        Dim buffer(UserName.Length - 1) As Byte
-        buffer = System.Text.Encoding.ASCII.GetBytes(UserName)
+        Dim buffer As Byte() = System.Text.Encoding.ASCII.GetBytes(UserName)
 
         Dim iElement As New ClsInformationElement(EnumInformationElementTypes.UserName, buffer)
         AuthElements.Add(iElement)
 
-        ReDim buffer(Password.Length - 1)
         buffer = System.Text.Encoding.ASCII.GetBytes(Password)
         iElement = New ClsInformationElement(EnumInformationElementTypes.Password, buffer)
         AuthElements.Add(iElement)
@@ -524,10 +521,9 @@ Public Class RemoteServiceConn
     End Sub
 
     Private Sub ReceiveInformation()
-        Dim buffer_size As Integer = 0
-        buffer_size = ProxySocket.Receive(WorkSocket.buffer, 0, BufferSize, System.Net.Sockets.SocketFlags.None)
-        Dim Data(buffer_size - 1) As Byte
-        Array.Copy(WorkSocket.buffer, Data, buffer_size)
+        Dim ReadCount As Integer = ProxySocket.Receive(WorkSocket.buffer, 0, BufferSize, System.Net.Sockets.SocketFlags.None)
+        Dim Data(ReadCount - 1) As Byte
+        Array.Copy(WorkSocket.buffer, Data, ReadCount)
         DecodeData(Data)
     End Sub
 
@@ -576,7 +572,6 @@ Public Class RemoteServiceConn
                         Dim csp As New Security.Cryptography.RSACryptoServiceProvider()
                         csp.FromXmlString(System.Text.Encoding.ASCII.GetString(ie.Payload))
                         Dim sharedkey As Byte()
-                        Dim Md5 = New ClsMD5()
 
                         sharedkey = System.Text.Encoding.ASCII.GetBytes(Left(Guid.NewGuid().ToString("N"), 16))
                         oRxRC4 = New ClsRC4(sharedkey)
@@ -642,7 +637,6 @@ Public Class RemoteServiceConn
             ClientState = ClientState.Data
             RaiseDiallerConnectionStatusUpdate(ConnectionStatus.CONNECTED, New TimeSpan)
         ElseIf data(0) = EnumInformationElementTypes.Waiting Then
-            Dim b As Byte() = New Byte(data(1)) {}
             Dim ts As TimeSpan = New TimeSpan(0, 0, BitConverter.ToInt32(data, 2))
             RaiseDiallerConnectionStatusUpdate(ConnectionStatus.ARIVAL_TIME_UPDATE, ts)
         ElseIf data(0) = EnumInformationElementTypes.WaitingForDbUpdate Then
