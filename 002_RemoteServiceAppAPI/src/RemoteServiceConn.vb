@@ -605,7 +605,7 @@ Public Class RemoteServiceConn
                             SearchResultList.Add(info)
                         End If
                     Case EnumInformationElementTypes.PollState
-                        PollOK = IIf(ie.Payload(0) = 0, 0, 1)
+                        PollOK = ie.Payload(0) <> 0
                         If (PollOK = False) Then
                             MyLastError = LastError.DIALLER_NOT_POLLING
                             Disconnect()
@@ -646,12 +646,12 @@ Public Class RemoteServiceConn
 
     Private Sub SendStartUdlRequest(AccountName As String, GroupNumber As Int16)
         ' Get a buffer to send the account and group name.
-        Dim temp As Byte() = System.Text.Encoding.ASCII.GetBytes(AccountName)
-        Dim temp1 As Byte() = BitConverter.GetBytes(GroupNumber)
-        Dim text As Byte() = New Byte(33) {}
-        Array.Copy(temp, 0, text, 0, Math.Min(temp.Length, 32))
-        Array.Copy(temp1, 0, text, 32, 2)
-        Dim tx As New ClsInformationElement(EnumInformationElementTypes.DesiredAccountandGroup, text)
+        Dim AccountBytes As Byte() = System.Text.Encoding.ASCII.GetBytes(AccountName)
+        Dim GroupBytes As Byte() = BitConverter.GetBytes(GroupNumber)
+        Dim Request As Byte() = New Byte(33) {}
+        Array.Copy(AccountBytes, 0, Request, 0, Math.Min(AccountBytes.Length, 32))
+        Array.Copy(GroupBytes, 0, Request, 32, 2)
+        Dim tx As New ClsInformationElement(EnumInformationElementTypes.DesiredAccountandGroup, Request)
 
         SendInformation(tx.GetMessage())
 
