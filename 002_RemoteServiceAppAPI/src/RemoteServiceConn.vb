@@ -14,7 +14,7 @@ Public Class RemoteServiceConn
 #Region "Private Properties"
 
     Private ProxySocket As System.Net.Sockets.Socket
-    Private WorkSocket As New ClsStateObject
+    Private ReceiveState As New ClsStateObject
     Private ProxyEP As System.Net.IPEndPoint
     Private MyLastError As LastError
     Private LinkEncrypted As Boolean
@@ -521,9 +521,9 @@ Public Class RemoteServiceConn
     End Sub
 
     Private Sub ReceiveInformation()
-        Dim ReadCount As Integer = ProxySocket.Receive(WorkSocket.buffer, 0, BufferSize, System.Net.Sockets.SocketFlags.None)
+        Dim ReadCount As Integer = ProxySocket.Receive(ReceiveState.buffer, 0, BufferSize, System.Net.Sockets.SocketFlags.None)
         Dim Data(ReadCount - 1) As Byte
-        Array.Copy(WorkSocket.buffer, Data, ReadCount)
+        Array.Copy(ReceiveState.buffer, Data, ReadCount)
         DecodeData(Data)
     End Sub
 
