@@ -3,7 +3,7 @@ Imports System.Net.Sockets
 Imports System.Threading
 
 Public Class RemoteServiceConnTests
-    Private Const ClientPort As Short = 21001
+    Private Const ClientPort As Integer = 21001
     Private Const DiallerPort As Integer = 21002
     Private Shared ReadOnly ServerStarted As New Lazy(Of RemoteServiceServer.Server)(
         Function()
