@@ -1,6 +1,3 @@
-''' <summary>
-''' Implicitly numbered, so LogIn is zero and the default step.
-''' </summary>
 Public Enum EnumGuiSteps
     LogIn
     Authenticator

@@ -2,9 +2,6 @@
 ''' Each value is an element type code, so renumbering a member changes what the other end reads.
 ''' </summary>
 Public Enum EnumInformationElementTypes As Integer
-    ''' <summary>
-    ''' Zero is the default of an unset field of this type.
-    ''' </summary>
     [null] = 0
     AccountName = 1
     GroupNumber = 2

@@ -1,6 +1,3 @@
-''' <summary>
-''' No explicit values, so inserting a member renumbers every later one.
-''' </summary>
 Public Enum EnumSubStates
     WaitForFirstData
     DecodeData

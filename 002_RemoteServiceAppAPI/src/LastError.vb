@@ -1,6 +1,3 @@
-''' <summary>
-''' NONE is zero and therefore what an unset field holds.
-''' </summary>
 Public Enum LastError
     NONE
     CONNECTION_FAILED
