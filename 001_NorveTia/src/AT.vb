@@ -660,7 +660,7 @@ Public Class AT
     ''' </summary>
     Private Function ReadDecimal() As Integer
         Dim res As String = ""
-        ReadDecimal = CInt("-1")
+        ReadDecimal = -1
 
         While CommandBuffer.Length > 0
             If IsNumeric(CommandBuffer.Chars(0)) Then
@@ -1096,7 +1096,7 @@ Public Class AT
         Select Case status
             Case RemoteServiceAppAPI.ConnectionStatus.DATABASE_UPDATE
                 RSAConnectionStatus = "Waiting for database update"
-            Case RemoteServiceAppAPI.ConnectionStatus.connected
+            Case RemoteServiceAppAPI.ConnectionStatus.CONNECTED
                 RSAConnectionStatus = "Connected"
                 AtSendConnect()
             Case RemoteServiceAppAPI.ConnectionStatus.ARIVAL_TIME_UPDATE

@@ -70,8 +70,6 @@ Public Class ClsIpLoopback
         Dim read As Integer = s.EndReceive(ar)
 
         If read > 0 Then
-            Dim tempData(read - 1) As Byte
-            Array.ConstrainedCopy(state.buffer, 0, tempData, 0, read)
             s.BeginReceive(state.buffer, 0, state.BufferSize, 0, New AsyncCallback(AddressOf readCallback), state)
         Else
             s.Close()

@@ -560,7 +560,6 @@ Public Class Form1
 
 #Region "Initialise"
     Private Sub CheckAndMakeFolders()
-        Dim ThisAssembly = System.Reflection.Assembly.GetExecutingAssembly
         If Directory.Exists(GetProgramDataPath() & "\Registry") = False Then
             Directory.CreateDirectory(GetProgramDataPath() & "\Registry")
         End If

@@ -14,7 +14,6 @@ Public Class FrmSettings
             Exit Sub
         End If
         My.Settings.ReRouteLength = _forwardLength
-        Dim connarray As New ArrayList
         'Connections
         My.Settings.Connections.Clear()
         ' A row that fails a check below leaves the handler before Save, so the cleared lists are

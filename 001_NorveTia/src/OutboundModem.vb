@@ -105,7 +105,6 @@ Public Class OutboundModem
         Dim buffer(responselength - 1) As Byte
         'Read the Data 
         ComPort.Read(buffer, 0, responselength)
-        Dim senderPort As SerialPort = CType(sender, SerialPort)
         Dim svalue As String = Encoding.ASCII.GetString(buffer)
         Console.WriteLine(ComPort.PortName & ": Data Received: " & BitConverter.ToString(buffer) & " " & svalue)
 

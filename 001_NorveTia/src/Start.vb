@@ -348,14 +348,12 @@ Public Module Start
     ''' Returns the first AT with this PortIdx, or Nothing if none matches.
     ''' </summary>
     Private Function FindAtInstance(ByVal PortIdx As Byte) As AT
-        Dim Res As AT = Nothing
         For Each StatElement As AT In ActiveRsaPorts
             If StatElement.PortIdx = PortIdx Then
-                Res = StatElement
                 Return StatElement
             End If
         Next
-        Return Res
+        Return Nothing
     End Function
 
 
