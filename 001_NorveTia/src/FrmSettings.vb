@@ -20,34 +20,32 @@ Public Class FrmSettings
         ' not written to disk in that pass.
         For Each _connectionrow As DataGridViewRow In DataGridView1.Rows
             If _connectionrow.IsNewRow = False Then
-                Dim _connectionstring As New String("")
-                Dim _connectionhost As New String("")
-                Dim _connectionUser As New String("")
-                Dim _connectionPass As New String("")
+                Dim _connectionstring As String = ""
+                Dim _connectionhost As String = ""
+                Dim _connectionUser As String = ""
+                Dim _connectionPass As String = ""
                 'Check for null
                 If _connectionrow.Cells("ConnName").Value IsNot Nothing Then
                     ' Only the empty string is rejected; a name of spaces passes.
                     If _connectionrow.Cells("ConnName").Value.ToString <> "" Then
                         _connectionstring = _connectionrow.Cells("ConnName").Value.ToString
                     Else
-                        ' With Option Strict off, "+" turns "1" into a number, so Index 2 is shown
-                        ' as row 3.
-                        MsgBox("The connection entry at row " & _connectionrow.Index + (1.ToString) & " does not have a name")
+                        MsgBox("The connection entry at row " & (_connectionrow.Index + 1) & " does not have a name")
                         Exit Sub
                     End If
                 Else
-                    MsgBox("The connection entry at row " & _connectionrow.Index + (1.ToString) & " does not have a name")
+                    MsgBox("The connection entry at row " & (_connectionrow.Index + 1) & " does not have a name")
                     Exit Sub
                 End If
                 If _connectionrow.Cells("ConnHost").Value IsNot Nothing Then
                     If _connectionrow.Cells("ConnHost").Value.ToString <> "" Then
                         _connectionhost = _connectionrow.Cells("ConnHost").Value.ToString
                     Else
-                        MsgBox("The connection entry at row " & _connectionrow.Index + (1.ToString) & " does not have a Host Name")
+                        MsgBox("The connection entry at row " & (_connectionrow.Index + 1) & " does not have a Host Name")
                         Exit Sub
                     End If
                 Else
-                    MsgBox("The connection entry at row " & _connectionrow.Index + (1.ToString) & " does not have a Host Name")
+                    MsgBox("The connection entry at row " & (_connectionrow.Index + 1) & " does not have a Host Name")
                     Exit Sub
                 End If
 
@@ -70,9 +68,9 @@ Public Class FrmSettings
         My.Settings.Modems.Clear()
         For Each _modemrow As DataGridViewRow In DataGridViewModems.Rows
             If _modemrow.IsNewRow = False Then
-                Dim _PortName As New String("")
-                Dim _BaudRate As New String("")
-                Dim _InitString As New String("")
+                Dim _PortName As String = ""
+                Dim _BaudRate As String = ""
+                Dim _InitString As String = ""
                 If _modemrow.Cells("PortName").Value IsNot Nothing Then
                     _PortName = _modemrow.Cells("PortName").Value.ToString
                 End If
@@ -109,12 +107,10 @@ Public Class FrmSettings
                 ' An entry with no comma makes _vals(1) throw. Example: "A,h,u,p" gives four
                 ' parts, while "A,h" gives two and leaves user and password empty.
                 Dim _vals() As String = _dbconnection.Split({","c}, 4)
-                Dim _name As New String("")
-                Dim _host As New String("")
-                Dim _user As New String("")
-                Dim _password As New String("")
-                _name = _vals(0)
-                _host = _vals(1)
+                Dim _name As String = _vals(0)
+                Dim _host As String = _vals(1)
+                Dim _user As String = ""
+                Dim _password As String = ""
                 If _vals.Length > 2 Then
                     _user = _vals(2)
                 End If
