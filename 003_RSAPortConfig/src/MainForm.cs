@@ -72,7 +72,7 @@ namespace RSAPortConfig
 
                     foreach (Device dev in _BrarozoRsaBus.ChildDevices)
                     {
-                        this.listPortNames.Items.Add(new ListPortNameItem((int)dev.Index, dev.FriendlyName));
+                        this.listPortNames.Items.Add(new ListPortNameItem(dev.Index, dev.FriendlyName));
                     }
 
                     // The list is sorted, so the device shown at position 0 is read through its item.
@@ -81,7 +81,7 @@ namespace RSAPortConfig
                     // stay equal to those in listPortNames_SelectedIndexChanged and
                     // IsPortConfigurationChanged, or an untouched port would be reported as
                     // changed.
-                    this.checkEnablePollingDelay.Checked = ((uint)selectedDev.GetDeviceParam("EnablePollDelay", (uint)1) != 0) ? true : false;
+                    this.checkEnablePollingDelay.Checked = (uint)selectedDev.GetDeviceParam("EnablePollDelay", (uint)1) != 0;
                     this.numPollDelayPeriod.Value = (uint)selectedDev.GetDeviceParam("PollDelayPeriod", (uint)25);
                     this.numConnectionWaitTimeout.Value = (uint)selectedDev.GetDeviceParam("ConnectWaitTimeout", (uint)240);
                     this.numDataWaitTimeout.Value = (uint)selectedDev.GetDeviceParam("DataWaitTimeout", (uint)30);
@@ -200,7 +200,7 @@ namespace RSAPortConfig
             {
                 _PreviousSelectedIndex = listPortNames.SelectedIndex;
                 Device currDev = _BrarozoRsaBus.ChildDevices[currPortIndex];
-                checkEnablePollingDelay.Checked = ((uint)currDev.GetDeviceParam("EnablePollDelay", (uint)1) != 0) ? true : false;
+                checkEnablePollingDelay.Checked = (uint)currDev.GetDeviceParam("EnablePollDelay", (uint)1) != 0;
                 numPollDelayPeriod.Value = (uint)currDev.GetDeviceParam("PollDelayPeriod", (uint)25);
                 numConnectionWaitTimeout.Value = (uint)currDev.GetDeviceParam("ConnectWaitTimeout", (uint)240);
                 numDataWaitTimeout.Value = (uint)currDev.GetDeviceParam("DataWaitTimeout", (uint)30);
@@ -213,12 +213,12 @@ namespace RSAPortConfig
 
             // Compares each field with the stored value for that device. Any difference means the
             // port has unsaved changes.
-            bool pollDelayFlag = this.checkEnablePollingDelay.Checked == ((uint)dev.GetDeviceParam("EnablePollDelay", (uint)1) != 0) ? false : true;
-            bool pollDelayPeriodFlag = this.numPollDelayPeriod.Value != (uint)dev.GetDeviceParam("PollDelayPeriod", (uint)25) ? true : false;
-            bool connectionWaitTimeout = this.numConnectionWaitTimeout.Value != (uint)dev.GetDeviceParam("ConnectWaitTimeout", (uint)240) ? true : false;
-            bool dataWaitTimeout = this.numDataWaitTimeout.Value != (uint)dev.GetDeviceParam("DataWaitTimeout", (uint)30) ? true : false;
+            bool pollDelayFlag = this.checkEnablePollingDelay.Checked != ((uint)dev.GetDeviceParam("EnablePollDelay", (uint)1) != 0);
+            bool pollDelayPeriodFlag = this.numPollDelayPeriod.Value != (uint)dev.GetDeviceParam("PollDelayPeriod", (uint)25);
+            bool connectionWaitTimeoutFlag = this.numConnectionWaitTimeout.Value != (uint)dev.GetDeviceParam("ConnectWaitTimeout", (uint)240);
+            bool dataWaitTimeoutFlag = this.numDataWaitTimeout.Value != (uint)dev.GetDeviceParam("DataWaitTimeout", (uint)30);
 
-            return pollDelayFlag || pollDelayPeriodFlag || connectionWaitTimeout || dataWaitTimeout;
+            return pollDelayFlag || pollDelayPeriodFlag || connectionWaitTimeoutFlag || dataWaitTimeoutFlag;
         }
 
         private void ReconfigureDeviceBW_DoWork(object sender, System.ComponentModel.DoWorkEventArgs e)
