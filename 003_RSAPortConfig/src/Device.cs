@@ -64,7 +64,7 @@ namespace RSAPortConfig
                 NativeMethods.SetupDiGetDeviceInterfaceDetail(_hDevInfoSet, ref aInterfaceData, ref aInterfaceDetailData, 256, out requiredSize, ref _DevInfoData);
                 CheckWin32Error("SetupDiGetDeviceInterfaceDetail");
                 ptr = Marshal.AllocHGlobal(256);
-                NativeMethods.CM_Get_Device_ID(_DevInfoData.devInst, ptr, 256, (uint)0);
+                NativeMethods.CM_Get_Device_ID(_DevInfoData.devInst, ptr, 256, 0);
                 CheckWin32Error("SetupDiGetDeviceInterfaceDetail");
                 _DeviceInstanceId = Marshal.PtrToStringAuto(ptr);
             }
@@ -82,7 +82,7 @@ namespace RSAPortConfig
             try
             {
                 ptr = Marshal.AllocHGlobal(256);
-                NativeMethods.CM_Get_Device_ID(deviceInstance, ptr, 256, (uint)0);
+                NativeMethods.CM_Get_Device_ID(deviceInstance, ptr, 256, 0);
                 CheckWin32Error("CM_Get_Device_ID");
                 _DeviceInstanceId = Marshal.PtrToStringAuto(ptr);
                 _hDevInfoSet = NativeMethods.SetupDiCreateDeviceInfoList(IntPtr.Zero, IntPtr.Zero);
@@ -245,7 +245,7 @@ namespace RSAPortConfig
             CheckWin32Error("SetupDiChangeState");
 
             var ptr = IntPtr.Zero;
-            var problem = 0;
+            var installFlags = 0;
             try
             {
                 var isX64Arch = IntPtr.Size == 8;
@@ -256,16 +256,16 @@ namespace RSAPortConfig
                 CheckWin32Error("SetupDiGetDeviceInstallParams");
 
                 if (isX64Arch)
-                    problem = ((NativeMethods.SP_DEVINSTALL_PARAMS_64)Marshal.PtrToStructure(ptr, typeof(NativeMethods.SP_DEVINSTALL_PARAMS_64))).Flags;
+                    installFlags = ((NativeMethods.SP_DEVINSTALL_PARAMS_64)Marshal.PtrToStructure(ptr, typeof(NativeMethods.SP_DEVINSTALL_PARAMS_64))).Flags;
                 else
-                    problem = ((NativeMethods.SP_DEVINSTALL_PARAMS_32)Marshal.PtrToStructure(ptr, typeof(NativeMethods.SP_DEVINSTALL_PARAMS_32))).Flags;
+                    installFlags = ((NativeMethods.SP_DEVINSTALL_PARAMS_32)Marshal.PtrToStructure(ptr, typeof(NativeMethods.SP_DEVINSTALL_PARAMS_32))).Flags;
             }
             finally
             {
                 if (ptr != IntPtr.Zero)
                     Marshal.FreeHGlobal(ptr);
             }
-            if ((problem & NativeMethods.DifFlags.DI_NEEDRESTART) != 0 || (problem & NativeMethods.DifFlags.DI_NEEDREBOOT) != 0)
+            if ((installFlags & NativeMethods.DifFlags.DI_NEEDRESTART) != 0 || (installFlags & NativeMethods.DifFlags.DI_NEEDREBOOT) != 0)
                 throw new ApplicationException("BRAROZO Bus device busy!");
 
             EnumerateChildDevices();
