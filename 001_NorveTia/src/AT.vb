@@ -886,21 +886,21 @@ Public Class AT
     ''' last character of the line.
     ''' </summary>
     Private Sub at_S() '  S<n> or S<n>=<m> Sets Register
-        Dim tmpS As Integer = 0
+        Dim RegisterIdx As Integer = 0
 
         RemoveFromCommandBuff(1)
-        tmpS = ReadDecimal()
+        RegisterIdx = ReadDecimal()
         If CommandBuffer.Length > 0 AndAlso CommandBuffer.Chars(0) = "=" Then
             RemoveFromCommandBuff(1)
-            Dim tmpS1 As Integer = ReadDecimal()
-            If (tmpS >= 0) And (tmpS <= 255) Then
-                S(tmpS) = CShort(tmpS1)
+            Dim RegisterValue As Integer = ReadDecimal()
+            If (RegisterIdx >= 0) And (RegisterIdx <= 255) Then
+                S(RegisterIdx) = CShort(RegisterValue)
             End If
             AtResult = AT_RESULT.OK
         ElseIf CommandBuffer = "?" Then
             RemoveFromCommandBuff(1)
-            If (tmpS >= 0) And (tmpS <= 255) Then
-                AtSendString(vbCrLf & S(tmpS).ToString)
+            If (RegisterIdx >= 0) And (RegisterIdx <= 255) Then
+                AtSendString(vbCrLf & S(RegisterIdx).ToString)
                 AtResult = AT_RESULT.OK
             Else
                 AtResult = AT_RESULT.ERROR_

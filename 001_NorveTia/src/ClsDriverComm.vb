@@ -72,18 +72,18 @@ Public Class ClsDriverComm
             bytesRead = sender.pipeClient.EndRead(Result)
         Catch ex As Exception
         End Try
-        Dim temp As Byte() = sender.RxBuffer
+        Dim Frame As Byte() = sender.RxBuffer
 
         If bytesRead <> 0 Then
             ' Reads fill the buffer until it holds one whole frame. The frame is processed before
             ' the next read is posted, so frames are handled one at a time and in order.
             sender.RxCount += bytesRead
-            If sender.RxCount = temp.Length Then
+            If sender.RxCount = Frame.Length Then
                 sender.RxCount = 0
                 ' Exceptions from malformed packets are discarded so nothing propagates out of the
                 ' callback.
                 Try
-                    ProcessInData(temp, sender)
+                    ProcessInData(Frame, sender)
                 Catch ex As Exception
                 End Try
                 ReDim sender.RxBuffer(140)
@@ -130,25 +130,25 @@ Public Class ClsDriverComm
         len = data(2)
 
         'drop control fields and create a buffer for the packet payload
-        Dim temp(len - 1) As Byte
+        Dim Payload(len - 1) As Byte
         'copy packet payload to the new buffer
-        Array.ConstrainedCopy(data, 4, temp, 0, len)
+        Array.ConstrainedCopy(data, 4, Payload, 0, len)
 
         'Process Type
         Select Case Type
             Case ClientPacketType.ClientPacketType_Data_IN
                 'raise event Data Received
                 sender.DataCountRx += len
-                sender.RaiseDataReceived(PortIdx, temp)
+                sender.RaiseDataReceived(PortIdx, Payload)
             Case ClientPacketType.ClientPacketType_State_IN
                 ' raise event Baud Rate Changed
-                Dim BaudRate As Integer = BitConverter.ToInt32(temp, 0)
+                Dim BaudRate As Integer = BitConverter.ToInt32(Payload, 0)
                 sender.CurrentBaudRate = BaudRate
                 ClsDebug.ThreadSafeTraceUpdate("Interfacor Client: Baud Rate Received  - " & BaudRate.ToString())
                 sender.RaiseBaudRateChanged(PortIdx, BaudRate)
             Case ClientPacketType.ClientPacketType_Control_IN
                 ' raise event Dtr Changed State
-                Dim CtrlState As UInt16 = BitConverter.ToUInt16(temp, 0)
+                Dim CtrlState As UInt16 = BitConverter.ToUInt16(Payload, 0)
                 ' Only bit 0 of the control word, DTR, is examined; a nonzero result converts to
                 ' True.
                 If ((CtrlState And &H1) = &H1) Then
@@ -191,10 +191,10 @@ Public Class ClsDriverComm
                 Array.ConstrainedCopy(data, 0, Output, 4, 128)
                 Output(2) = 128
                 'prepare new data buffer
-                Dim tempData(DataLen - 128) As Byte
-                Array.ConstrainedCopy(data, 128, tempData, 0, DataLen - 128)
+                Dim RemainingData(DataLen - 128) As Byte
+                Array.ConstrainedCopy(data, 128, RemainingData, 0, DataLen - 128)
                 DataLen = DataLen - 128
-                data = tempData
+                data = RemainingData
             End If
             'check if pipe is in valid state then write data to it
             If pipeClient.IsConnected Then
